@@ -1,0 +1,55 @@
+Partial Class consolefrm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ReconnectTimer As Timer
+    Friend WithEvents LoginPanelMain As Panel
+    Friend WithEvents lblStatusText As Label
+    Friend WithEvents Link_ForgotPassword As LinkLabel
+    Friend WithEvents chkRememberPassword As CheckBox
+    Friend WithEvents btnConnect As Button
+    Friend WithEvents txtPassword As MaskedTextBox
+    Friend WithEvents txtNickName As TextBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label4 As Label
+    Friend WithEvents LoginDetailsPanel As Panel
+    Friend WithEvents ChannelsPanel As Panel
+    Friend WithEvents lblProfileArea As LinkLabel
+    Friend WithEvents lblOptions As LinkLabel
+    Friend WithEvents lblAboutHikari As LinkLabel
+    Friend WithEvents lblTalkToHikari As LinkLabel
+    Friend WithEvents lvChannels As ListView
+    Friend WithEvents ColumnHeader1 As ColumnHeader
+    Friend WithEvents ColumnHeader2 As ColumnHeader
+    Friend WithEvents GroupBox_AnimeCards As GroupBox
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents lblSubmitACard As LinkLabel
+    Friend WithEvents lblViewCards As LinkLabel
+    Friend WithEvents lblBuyCard As LinkLabel
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents lblNickMentions As LinkLabel
+    Friend WithEvents lblYellow As Label
+    Friend WithEvents lblPurple As Label
+    Friend WithEvents lblBlue As Label
+    Friend WithEvents lblGreen As Label
+    Friend WithEvents lblRed As Label
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents lblTitle As Label
+    Friend WithEvents ChannelInfoPanel As Panel
+    Friend WithEvents btnJoinChannel As Button
+    Friend WithEvents lblChannelDescription As Label
+    Friend WithEvents lblTitleChannel As Label
+    Friend WithEvents LinkChannelWebsite As LinkLabel
+    Friend WithEvents ChatDialogPanel As Panel
+    Friend WithEvents pb_ArrowDown As PictureBox
+    Friend WithEvents lblChat As Label
+    Friend WithEvents lstOptionsListBox As ListBox
+    Friend WithEvents TalkTimer As Timer
+    Friend WithEvents Arrow_Movement_Timer As Timer
+    Friend WithEvents lblNewToHikari As Label
+    Friend WithEvents btnSignup As Button
+    Friend WithEvents pb_Load As PictureBox
+    Friend WithEvents pb_SelectChannel As PictureBox
+    Friend WithEvents DelayTimer As System.Windows.Forms.Timer
+    Friend WithEvents lblHikariName As Label
+    Friend WithEvents GroupBox1 As GroupBox
+End Class
