@@ -48,7 +48,7 @@ Public Class chatfrm
 
     Private Async Sub btnFindAllFellowCardOwners_Click(sender As Object, e As EventArgs)
         If (Await general_2.Download_OwnedCardList_IfNeeded()) = False Then
-            general.CreateChatBox(Me.strChatChannelLCase, "Couldn't get the cards that you own. Try again later.", general.TextType.Error_Text, "", Nothing)
+            general.CreateChatBox(Me.strChatChannelLCase, "Couldn't get the cards that you own. Try again later.", general.TextType.Notice, "", Nothing)
         Else
             Dim objLinkLabel As LinkLabel = DirectCast(sender, LinkLabel)
             Dim strFriendNick As String = String.Empty
@@ -101,7 +101,7 @@ Public Class chatfrm
         If intSelectedItemsCount = 0 Then Exit Sub
         ' No more than 3 users per MODE line.
         If intSelectedItemsCount > 3 Then
-            general.CreateChatBox(Me.strChatOriginalCasingChannelName, "Please select a maximum of 3 users in the list for " & strModeName, general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+            general.CreateChatBox(Me.strChatOriginalCasingChannelName, "Please select a maximum of 3 users in the list for " & strModeName, general.TextType.Notice, "", Me.MainFlowLayoutPanel)
             Exit Sub
         End If
 
@@ -129,7 +129,7 @@ Public Class chatfrm
         If HikariClient.HikariConnected = False Then Exit Sub
         If strNick.ToLower = HikariClient.NicknameLCase Then Exit Sub
         If Not HikariClient.HikariConnected Or Not general.ClientIsOpInChannel(strChannel) Then
-            general.CreateChatBox(strChannel, "You are not channel operator", general.TextType.Error_Text, "", Nothing)
+            general.CreateChatBox(strChannel, "You are not channel operator", general.TextType.Notice, "", Nothing)
             Exit Sub
         End If
 
@@ -184,7 +184,7 @@ Public Class chatfrm
             ' Network admins pass this check without channel operator status; kick and queued ban
             ' do not allow that.
             If ((HikariClient.HikariConnected = False) Or Not general.ClientIsOpInChannel(strChannel)) AndAlso general_2.UserIsNetworkAdmin = False Then
-                general.CreateChatBox(strChannel, "You are not channel operator", general.TextType.Error_Text, "", Nothing)
+                general.CreateChatBox(strChannel, "You are not channel operator", general.TextType.Notice, "", Nothing)
             Else
                 Dim intSelectedItemsCount As Integer = -1
                 Dim strKickReason As String = "Bye"
@@ -235,12 +235,12 @@ Public Class chatfrm
             If String.Compare(strNick, HikariClient.NicknameLCase) <> 0 Then
 
                 If (HikariClient.HikariConnected = False) Or (Not (general.ClientIsOpInChannel(strChannel))) Then
-                    general.CreateChatBox(strChannel, "You are not channel operator", general.TextType.Error_Text, "", Nothing)
+                    general.CreateChatBox(strChannel, "You are not channel operator", general.TextType.Notice, "", Nothing)
                 Else
                     ' The limit is checked only once before adding. A call that starts with 9
                     ' queued entries can still add up to 10 more.
                     If general.lstBanQueueList.Count >= 10 Then
-                        general.CreateChatBox(strChannel, "Ban queue list is full. Cannot continue ban at this time.", general.TextType.Error_Text, "", Nothing)
+                        general.CreateChatBox(strChannel, "Ban queue list is full. Cannot continue ban at this time.", general.TextType.Notice, "", Nothing)
                         Exit Sub
                     End If
 
@@ -316,7 +316,7 @@ Public Class chatfrm
                 ' DownloadingBanList is shared across windows, so only one ban-list request is
                 ' outstanding at a time. The dialog opens only once bolBanListReceived is set.
                 If general.DownloadingBanList Then Exit Sub
-                general.CreateChatBox(Me.strChatChannelLCase, "Retrieving channel info...", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+                general.CreateChatBox(Me.strChatChannelLCase, "Retrieving channel info...", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
                 general.DownloadingBanList = True
                 ' "MODE <chan> b" with no nick requests the channel ban list.
                 Await HikariClient.SendRawText("MODE " & Me.strChatChannelLCase & " b")
@@ -338,14 +338,14 @@ Public Class chatfrm
             Dim bolIsAction As Boolean
 
             If Not HikariClient.HikariConnected Then
-                general.CreateChatBox(strChannel, "Hikari Anime Chat is offline", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+                general.CreateChatBox(strChannel, "Hikari Anime Chat is offline", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
                 Exit Sub
             End If
 
             ' The offline and flood checks run before the box is cleared, so rejected text stays
             ' in the box.
             If Not general_2.AntiFloodAllowsChat() Then
-                general.CreateChatBox(strChannel, "You're chatting too quickly! Please wait a few moments.", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+                general.CreateChatBox(strChannel, "You're chatting too quickly! Please wait a few moments.", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
                 Exit Sub
             End If
 
@@ -386,10 +386,10 @@ Public Class chatfrm
                 ' Any input starting with "/p" posts the points, not only "/points".
                 If strChatTextLCase.StartsWith("/p") Or strChatTextLCase.StartsWith("/points") Then
                     If Not general_2.Points.DownloadedAlready Then
-                        general.CreateChatBox(strChannel, "Your points aren't downloaded yet. Try again in a few seconds.", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+                        general.CreateChatBox(strChannel, "Your points aren't downloaded yet. Try again in a few seconds.", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
                         Exit Sub
                     End If
-                    general.CreateChatBox(strChannel, general_2.Points.strPointsTextHolder, general.TextType.Normal_Text, HikariClient.Nickname, Me.MainFlowLayoutPanel)
+                    general.CreateChatBox(strChannel, general_2.Points.strPointsTextHolder, general.TextType.Normal, HikariClient.Nickname, Me.MainFlowLayoutPanel)
                     Await HikariClient.CmdSendMessage(strChannel, general_2.Points.strPointsTextHolder, False)
                     Exit Sub
                 ElseIf strChatTextLCase.StartsWith("/clear") Then
@@ -407,9 +407,9 @@ Public Class chatfrm
             strChatText = strChatText.Replace("          ", " ")
 
             If bolIsAction Then
-                general.CreateChatBox(strChannel, strChatText, general.TextType.Action_Text, HikariClient.Nickname, Me.MainFlowLayoutPanel)
+                general.CreateChatBox(strChannel, strChatText, general.TextType.Action, HikariClient.Nickname, Me.MainFlowLayoutPanel)
             Else
-                general.CreateChatBox(strChannel, strChatText, general.TextType.Normal_Text, HikariClient.Nickname, Me.MainFlowLayoutPanel)
+                general.CreateChatBox(strChannel, strChatText, general.TextType.Normal, HikariClient.Nickname, Me.MainFlowLayoutPanel)
             End If
             Await HikariClient.CmdSendMessage(strChannel, strChatText, bolIsAction)
 
@@ -452,7 +452,7 @@ Public Class chatfrm
     Private Async Sub btnWhereIs_Click(sender As Object, e As EventArgs)
 
         If general_2.bolWhereIsBusy Then
-            general.CreateChatBox(Me.strChatChannelLCase, "Please wait a little before the next search request", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+            general.CreateChatBox(Me.strChatChannelLCase, "Please wait a little before the next search request", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
             Exit Sub
         End If
 
@@ -461,7 +461,7 @@ Public Class chatfrm
         ' or blank input ends the search.
         If strSearchNick = "0cancelled0" Xor String.IsNullOrWhiteSpace(strSearchNick) Then Exit Sub
 
-        general.CreateChatBox(Me.strChatChannelLCase, "Searching for " & strSearchNick & "...", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+        general.CreateChatBox(Me.strChatChannelLCase, "Searching for " & strSearchNick & "...", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
         Await HikariClient.cmdWhereIsUser(strSearchNick)
 
     End Sub
@@ -474,7 +474,7 @@ Public Class chatfrm
             Dim strUserInQuestionNick As String = Me.ListView1.SelectedItems(0).Name
             If String.Compare(strUserInQuestionNick, HikariClient.Nickname, True) = 0 Then
                 'can't G-Line yourself
-                general.CreateChatBox(Me.strChatChannelLCase, "Can't G-Line yourself!", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+                general.CreateChatBox(Me.strChatChannelLCase, "Can't G-Line yourself!", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
             Else
                 Dim strReasonForGLine As String = formhandling.InputBox2("Reason for G-line", strUserInQuestionNick, "No Reason Specified", 50, False, False)
                 ' A non-admin is still shown the reason prompt, but nothing is sent. The G-line
@@ -496,7 +496,7 @@ Public Class chatfrm
             Dim strUserInQuestionNick As String = Me.ListView1.SelectedItems(0).Name
 
             If String.Compare(strUserInQuestionNick, HikariClient.Nickname, True) = 0 Then
-                general.CreateChatBox(Me.strChatChannelLCase, "Can't Shun yourself!", general.TextType.Error_Text, "", Me.MainFlowLayoutPanel)
+                general.CreateChatBox(Me.strChatChannelLCase, "Can't Shun yourself!", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
             Else
                 Dim strShunReason As String = formhandling.InputBox2("Reason for Shun", strUserInQuestionNick, "No Reason Specified", 50, False, False)
                 Dim strShunDuration As String = formhandling.InputBox2("Shun for how long?", "How long?", "15m", 5, False, False)

@@ -170,7 +170,7 @@ Module ignoremodule
             ' still refused.
             If strNickToIgnoreLCase = HikariClient.NicknameLCase Then
                 If formhandling.bolUserIsInAChannel = True Then
-                    general.CreateChatBox(formhandling.strActiveChannelOrPM_LCase, "Cannot block yourself", general.TextType.Info, "", Nothing)
+                    general.CreateChatBox(formhandling.strActiveChannelOrPM_LCase, "Cannot block yourself", general.TextType.Notice, "", Nothing)
                 Else
                     MessageBox.Show("You cannot block yourself", "Block", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If

@@ -411,6 +411,7 @@ Public Class mdifrm
     Private Sub Main_Timer_Tick(sender As System.Object, e As System.EventArgs) Handles Main_Timer.Tick
         'If reconnecting is on (timer), re-initiate connecting after 180 seconds, or 3 minutes. Only try 60 times only
         If Reconnect_timer > -1 Then
+            Reconnect_timer += 1
             If Reconnect_timer = 180 Then
                 Reconnect_timer = 0
                 If intReconnect_Tries = 60 Then
@@ -770,7 +771,7 @@ Public Class mdifrm
 
         'Rejoin the channels that were open before reconnecting
         If lstRejoinChannels.Count > 0 Then
-            JoinAutoChannels(lstRejoinChannels)
+            JoinAutoChannels(lstRejoinChannels.ToList())
             lstRejoinChannels.Clear()
         End If
 

@@ -94,13 +94,13 @@ Public Class privatechatfrm
         If e.KeyCode = Keys.Enter Then
 
             If Not HikariClient.HikariConnected Then
-                CreateChatBox(strActivePrivateUserLCase, "Hikari Anime Chat is offline", TextType.InfoOrAction, "", MainFlowLayoutPanel)
+                CreateChatBox(strActivePrivateUserLCase, "Hikari Anime Chat is offline", TextType.Notice, "", MainFlowLayoutPanel)
                 Exit Sub
             End If
 
             'block any private messages from ignored
             If IsUserIgnored(strActivePrivateUserLCase, IgnoreType.PrivateType) = True Then
-                CreateChatBox(strActivePrivateUserLCase, strActivePrivateUser & " is in your ignore list. Your message cannot be delivered", TextType.InfoOrAction, "", MainFlowLayoutPanel)
+                CreateChatBox(strActivePrivateUserLCase, strActivePrivateUser & " is in your ignore list. Your message cannot be delivered", TextType.Notice, "", MainFlowLayoutPanel)
                 Exit Sub
             End If
 
@@ -111,7 +111,7 @@ Public Class privatechatfrm
 
             'check if they can actually chat first
             If AntiFloodAllowsChat() = False Then
-                CreateChatBox(strActivePrivateUserLCase, "You're chatting too quickly! Please wait a few moments.", TextType.InfoOrAction, "", MainFlowLayoutPanel)
+                CreateChatBox(strActivePrivateUserLCase, "You're chatting too quickly! Please wait a few moments.", TextType.Notice, "", MainFlowLayoutPanel)
                 Exit Sub
             End If
 
@@ -159,7 +159,7 @@ Public Class privatechatfrm
                 ' by the points text and sent as a normal message.
                 If strChatText_Lower.StartsWith("/points") Or strChatText_Lower.StartsWith("/p") Then
                     If Points.DownloadedAlready = False Then
-                        CreateChatBox(strActivePrivateUserLCase, "Your points aren't downloaded yet. Try again in a few seconds.", TextType.InfoOrAction, "", MainFlowLayoutPanel)
+                        CreateChatBox(strActivePrivateUserLCase, "Your points aren't downloaded yet. Try again in a few seconds.", TextType.Notice, "", MainFlowLayoutPanel)
                         Exit Sub
                     Else
                         strChatText = Points.strPointsTextHolder
@@ -183,7 +183,7 @@ Public Class privatechatfrm
                 CreateChatBox(strActivePrivateUserLCase, strChatText, TextType.Action, HikariClient.Nickname, MainFlowLayoutPanel)
                 Await HikariClient.CmdSendMessage(strActivePrivateUserLCase, strChatText, True)
             Else 'standard say
-                CreateChatBox(strActivePrivateUserLCase, strChatText, TextType.Message, HikariClient.Nickname, MainFlowLayoutPanel)
+                CreateChatBox(strActivePrivateUserLCase, strChatText, TextType.Normal, HikariClient.Nickname, MainFlowLayoutPanel)
                 Await HikariClient.CmdSendMessage(strActivePrivateUserLCase, strChatText, False)
             End If
 
