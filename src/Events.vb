@@ -12,6 +12,39 @@ Partial Module Events
     Await SendRawText("SECONDLIST " & strList)
   End Sub
 
+  ''' <summary>
+  ''' A user opened a card store in a channel (SECONDJOIN, or our own store once it is created):
+  ''' the channel window lists a link to it. strStoreData is "count-id,id,...".
+  ''' </summary>
+  Public Sub OnSecondListJoined(ByVal strNick As String, ByVal strChannel As String, ByVal strStoreData As String)
+    If String.IsNullOrWhiteSpace(strNick) Or String.IsNullOrWhiteSpace(strChannel) Then Exit Sub
+    Dim frm As chatfrm = DirectCast(FindChatWindow(strChannel), chatfrm)
+    If IsNothing(frm) Then Exit Sub
+    Dim strNickLower As String = strNick.ToLower
+    If IsNothing(strStoreData) Then strStoreData = String.Empty
+    ' The card count is the part before the first "-", e.g. "2-12,40" gives "2".
+    Dim strCount As String = strStoreData
+    If strCount.Contains("-") Then strCount = strCount.Substring(0, strCount.IndexOf("-"))
+
+    frm.dictionary_NewSecondList(strNickLower) = strStoreData
+
+    Dim lnkStore As LinkLabel = Nothing
+    Dim ctrlFound() As Control = frm.StoresLayoutPanel.Controls.Find("Store_" & strNickLower, False)
+    If ctrlFound.Length > 0 Then
+      lnkStore = DirectCast(ctrlFound(0), LinkLabel)
+    Else
+      lnkStore = New LinkLabel
+      lnkStore.Name = "Store_" & strNickLower
+      lnkStore.AutoSize = True
+      AddHandler lnkStore.Click, AddressOf frm.btnFindAllFellowCardOwners_Click
+      frm.StoresLayoutPanel.Controls.Add(lnkStore)
+    End If
+    lnkStore.Tag = strNick
+    lnkStore.Text = strNick & " (" & strCount & ")"
+    lnkStore.Enabled = True
+    UpdateStoreListCount(frm.StoresLayoutPanel, frm.lblCardSellerCount)
+  End Sub
+
   Public Async Sub APPSTART(ByVal strValue As String)
     ' Blank input stops here, and so does input that converts to blank, so Double.Parse never sees
     ' an empty string.
@@ -128,7 +161,7 @@ Partial Module Events
       ' updated.
       MarketSellForm.lstSoldCardIDs.Add(strMessage)
       MarketSellForm.SellerMarkCard_AsSold_Or_AvailableAgain(strMessage, strNick, False)
-      UpdateCardRelatedForms(, True, strMessage)
+      UpdateCardRelatedForms(False, True, strMessage)
       If Not MarketSellFormOpen Then Exit Sub
       If Not MarketSellForm.Market.bolStoreIsActive Then Exit Sub
       Await SendRawText("NOTICE " & MarketSellForm.Market.strChanName & " sold" & strMessage)

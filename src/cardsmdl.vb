@@ -2,6 +2,7 @@ Imports System.Collections.Specialized
 Imports System.Drawing.Imaging
 Imports System.IO
 Imports System.Net.Http
+Imports System.Runtime.CompilerServices
 
 Public Module cardsmdl
 
@@ -429,6 +430,7 @@ Public Module cardsmdl
     ''' <summary>
     ''' A Nothing list throws here.
     ''' </summary>
+    <Extension()>
     Public Function GenericListToStringCollection(ByRef GenericList As List(Of String)) As StringCollection
         Dim col As New StringCollection
         col.AddRange(GenericList.ToArray)

@@ -46,7 +46,7 @@ Public Class chatfrm
 
     End Sub
 
-    Private Async Sub btnFindAllFellowCardOwners_Click(sender As Object, e As EventArgs)
+    Friend Async Sub btnFindAllFellowCardOwners_Click(sender As Object, e As EventArgs)
         If (Await general_2.Download_OwnedCardList_IfNeeded()) = False Then
             general.CreateChatBox(Me.strChatChannelLCase, "Couldn't get the cards that you own. Try again later.", general.TextType.Notice, "", Nothing)
         Else
@@ -309,7 +309,7 @@ Public Class chatfrm
             Dim irc As HikariClient.IRCChannel = Nothing
             irc = HikariClient.GetIRCChannel(Me.strChatChannelLCase)
 
-            If irc.Equals(Nothing) Then Exit Sub
+            If irc Is Nothing Then Exit Sub
             If irc.ChanModes.bolBanListReceived Then
                 Me.ShowChannelDialog()
             Else

@@ -637,6 +637,7 @@ Partial Public Class consolefrm
 
             Dim objStringBuilder As New System.Text.StringBuilder
             Dim objStringWriter As New StringWriter(objStringBuilder)
+            objStringWriter.NewLine = vbNewLine 'the script engine splits on CRLF; Mono's default NewLine is LF
             Dim strTemp As String
             Dim objTextReader As New System.IO.StringReader(strAllScripts)
 

@@ -5,7 +5,7 @@ Public Class imageviewerfrm
     ''' offered to other programs.
     ''' </summary>
     Private Sub lblCopyToClipboard_LinkClicked(sender As Object, e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblCopyToClipboard.LinkClicked
-        If Not IsNothing(pb_Main) Then
+        If Not IsNothing(pb_Main.Image) Then
             Clipboard.Clear()
             Clipboard.SetImage(pb_Main.Image)
             MsgBox("Copied image to clipboard", vbInformation, "Copied to clipboard")

@@ -243,7 +243,7 @@ Public Class mdifrm
         End If
     End Sub
 
-    Private Sub ShowConsoleText(ByRef strText As String)
+    Public Sub ShowConsoleText(ByRef strText As String)
         If ChanServConsoleWindowOpen = True Then
             strText = strText.Replace(strServerIP, "Hikari")
             ChanServForm.OutputConsoleText(strText)

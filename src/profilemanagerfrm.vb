@@ -7,6 +7,7 @@ Public Class profilemanagerfrm
 
     Private ProfileType As String
     Private bolBusyDeleting As Boolean
+    Private bolBusyLoadingFullSizeImage As Boolean
     Private strProfileDescriptionRecorder As String
 
 #Region "Delegates"
@@ -232,11 +233,74 @@ Public Class profilemanagerfrm
 
     End Sub
 
-    Private Sub ShowSelectedImage()
+    Private Async Sub ShowSelectedImage()
 
         If Me.lv_Thumbnails.SelectedItems.Count = 0 Then Exit Sub
         Dim strFileNumber As String = Me.lv_Thumbnails.SelectedItems.Item(0).Name
         If String.IsNullOrEmpty(strFileNumber) Then Exit Sub
+        If bolBusyLoadingFullSizeImage Then Exit Sub
+
+        ' Fetched as the profile viewer fetches full-size images: the copy cached in
+        ' dictionary_ProfileImagesFullSize is used when the server reports the same size.
+        Dim uriImageRequest As New Uri("https://profiles.example/app4/user.ashx?action=image-get")
+        Dim strImageKey As String = HikariClient.NicknameLCase
+        Dim lstProfileFileImages As List(Of SplitType) = Nothing
+        Dim intFoundImageIndex As Integer = -1
+        Dim imgFullSizeImage As Image = Nothing
+
+        Try
+            bolBusyLoadingFullSizeImage = True
+            If dictionary_ProfileImagesFullSize.TryGetValue(strImageKey, lstProfileFileImages) Then
+                intFoundImageIndex = lstProfileFileImages.FindIndex(Function(img) String.Compare(img.strFileImageNumber, strFileNumber) = 0)
+            Else
+                lstProfileFileImages = New List(Of SplitType)
+            End If
+
+            ASPClient.DefaultRequestHeaders.Add("DestinationProfile", strImageKey)
+            If intFoundImageIndex > -1 Then
+                ASPClient.DefaultRequestHeaders.Add("ProfileImageFileSize", lstProfileFileImages(intFoundImageIndex).FileStream.Length.ToString)
+            Else
+                ASPClient.DefaultRequestHeaders.Add("ProfileImageFileSize", "NA")
+            End If
+            ASPClient.DefaultRequestHeaders.Add("RequestProfileImageIndex", strFileNumber)
+
+            Dim response_image As Byte() = Await ASPClient.GetByteArrayAsync(uriImageRequest)
+            Dim rawMessage As String = Encoding.UTF8.GetString(response_image)
+
+            If rawMessage.StartsWith("ok-same") Then
+                lstProfileFileImages(intFoundImageIndex).FileStream.Position = 0
+                imgFullSizeImage = Image.FromStream(lstProfileFileImages(intFoundImageIndex).FileStream)
+            ElseIf rawMessage.StartsWith("ok-") Then
+                Dim lstResponseBytes As List(Of Byte) = response_image.ToList
+                lstResponseBytes.RemoveRange(0, 3)
+                Dim strTempImage As New SplitType
+                strTempImage.FileStream = New MemoryStream(lstResponseBytes.ToArray)
+                strTempImage.strFileImageNumber = strFileNumber
+                imgFullSizeImage = Image.FromStream(strTempImage.FileStream)
+
+                If intFoundImageIndex > -1 Then
+                    lstProfileFileImages(intFoundImageIndex) = strTempImage
+                Else
+                    lstProfileFileImages.Add(strTempImage)
+                End If
+                dictionary_ProfileImagesFullSize(strImageKey) = lstProfileFileImages
+            ElseIf rawMessage.StartsWith("error-notfound") Then
+                MessageBox.Show("The requested image no longer exists; it's been deleted.", "Image Not Found", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+
+            If Not IsNothing(imgFullSizeImage) Then
+                Dim ImageViewer As New imageviewerfrm
+                ImageViewer.pb_Main.Image = imgFullSizeImage
+                ImageViewer.Show()
+            End If
+
+        Catch ex As Exception
+        Finally
+            ASPClient.DefaultRequestHeaders.Remove("DestinationProfile")
+            ASPClient.DefaultRequestHeaders.Remove("ProfileImageFileSize")
+            ASPClient.DefaultRequestHeaders.Remove("RequestProfileImageIndex")
+            bolBusyLoadingFullSizeImage = False
+        End Try
 
     End Sub
 

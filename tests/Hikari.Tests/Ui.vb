@@ -41,4 +41,22 @@ Public Module Ui
         Loop While Now < dateUntil
         Return False
     End Function
+    ''' <summary>
+    ''' Waits for a message box, answers it with the given result and returns its text
+    ''' (Nothing when none came up in time).
+    ''' </summary>
+    Public Function TakeMessage(Optional answer As DialogResult = DialogResult.OK, Optional intSeconds As Integer = 20) As String
+        Dim strText As String = Nothing
+        WaitFor(Function()
+                    For Each f As Form In Application.OpenForms
+                        If f.GetType().Name = "MessageBoxForm" Then
+                            strText = CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                            f.DialogResult = answer
+                            Return True
+                        End If
+                    Next
+                    Return False
+                End Function, intSeconds)
+        Return strText
+    End Function
 End Module
