@@ -55,7 +55,7 @@ Partial Class ChatTemplatefrm
         Me.TemplateLinkLabelChat.LinkArea = New System.Windows.Forms.LinkArea(0, 0)
         Me.TemplateLinkLabelChat.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.TemplateLinkLabelChat.Location = New System.Drawing.Point(58, 22)
-        Me.TemplateLinkLabelChat.MaximumSize = New System.Drawing.Size(600, 0)
+        Me.TemplateLinkLabelChat.MaximumSize = New System.Drawing.Size(598, 0)
         Me.TemplateLinkLabelChat.Name = "TemplateLinkLabelChat"
         Me.TemplateLinkLabelChat.Size = New System.Drawing.Size(63, 16)
         Me.TemplateLinkLabelChat.TabIndex = 3
@@ -63,16 +63,16 @@ Partial Class ChatTemplatefrm
         '
         'TemplateLinkLabelTimeAndCopy
         '
+        Me.TemplateLinkLabelTimeAndCopy.AutoSize = True
         Me.TemplateLinkLabelTimeAndCopy.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TemplateLinkLabelTimeAndCopy.LinkArea = New System.Windows.Forms.LinkArea(9, 4)
         Me.TemplateLinkLabelTimeAndCopy.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
-        Me.TemplateLinkLabelTimeAndCopy.Location = New System.Drawing.Point(540, 4)
+        Me.TemplateLinkLabelTimeAndCopy.Location = New System.Drawing.Point(575, 4)
         Me.TemplateLinkLabelTimeAndCopy.Name = "TemplateLinkLabelTimeAndCopy"
-        Me.TemplateLinkLabelTimeAndCopy.Size = New System.Drawing.Size(120, 16)
+        Me.TemplateLinkLabelTimeAndCopy.Size = New System.Drawing.Size(77, 13)
         Me.TemplateLinkLabelTimeAndCopy.TabIndex = 2
         Me.TemplateLinkLabelTimeAndCopy.TabStop = True
         Me.TemplateLinkLabelTimeAndCopy.Text = "12:00 PM Copy"
-        Me.TemplateLinkLabelTimeAndCopy.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'TemplateLinklblNickname
         '
@@ -107,16 +107,16 @@ Partial Class ChatTemplatefrm
         '
         'TemplateLinkLabelTimeAndCopyOther
         '
+        Me.TemplateLinkLabelTimeAndCopyOther.AutoSize = True
         Me.TemplateLinkLabelTimeAndCopyOther.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.TemplateLinkLabelTimeAndCopyOther.LinkArea = New System.Windows.Forms.LinkArea(9, 4)
         Me.TemplateLinkLabelTimeAndCopyOther.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
-        Me.TemplateLinkLabelTimeAndCopyOther.Location = New System.Drawing.Point(540, 4)
+        Me.TemplateLinkLabelTimeAndCopyOther.Location = New System.Drawing.Point(575, 4)
         Me.TemplateLinkLabelTimeAndCopyOther.Name = "TemplateLinkLabelTimeAndCopyOther"
-        Me.TemplateLinkLabelTimeAndCopyOther.Size = New System.Drawing.Size(120, 16)
+        Me.TemplateLinkLabelTimeAndCopyOther.Size = New System.Drawing.Size(77, 13)
         Me.TemplateLinkLabelTimeAndCopyOther.TabIndex = 1
         Me.TemplateLinkLabelTimeAndCopyOther.TabStop = True
         Me.TemplateLinkLabelTimeAndCopyOther.Text = "12:00 PM Copy"
-        Me.TemplateLinkLabelTimeAndCopyOther.TextAlign = System.Drawing.ContentAlignment.TopRight
         '
         'TemplateLinkLabelChatOther
         '
@@ -125,7 +125,7 @@ Partial Class ChatTemplatefrm
         Me.TemplateLinkLabelChatOther.LinkArea = New System.Windows.Forms.LinkArea(0, 0)
         Me.TemplateLinkLabelChatOther.LinkBehavior = System.Windows.Forms.LinkBehavior.HoverUnderline
         Me.TemplateLinkLabelChatOther.Location = New System.Drawing.Point(6, 4)
-        Me.TemplateLinkLabelChatOther.MaximumSize = New System.Drawing.Size(530, 0)
+        Me.TemplateLinkLabelChatOther.MaximumSize = New System.Drawing.Size(560, 0)
         Me.TemplateLinkLabelChatOther.Name = "TemplateLinkLabelChatOther"
         Me.TemplateLinkLabelChatOther.Size = New System.Drawing.Size(81, 16)
         Me.TemplateLinkLabelChatOther.TabIndex = 0

@@ -343,7 +343,8 @@ Public Module HikariClient
                 Await SendRawText("PONG :" & GetParam(lstParams, lstParams.Count - 1))
 
             Case "ERROR"
-                strLastServerError = GetParam(lstParams, 0)
+                ' A reason found earlier (433) is kept; the ERROR after our QUIT says nothing more.
+                If String.IsNullOrEmpty(strLastServerError) Then strLastServerError = GetParam(lstParams, 0)
 
             Case "001"
                 mdifrm.StartProgram()
@@ -468,7 +469,7 @@ Public Module HikariClient
                     ShowServerReply(strCommand, lstParams)
                 End If
 
-            Case "403", "405", "471", "473", "474", "475", "477"
+            Case "405", "471", "473", "474", "475", "477"
                 ' Join refused.
                 mdifrm.UpdateConsoleDisplay("Cannot join " & GetParam(lstParams, 1) & ": " & GetParam(lstParams, lstParams.Count - 1))
                 ShowServerReply(strCommand, lstParams)

@@ -1,6 +1,36 @@
 Imports System.Windows.Forms
 
 Public Class chatfrm
+    ''' <summary>
+    ''' Key of this window in lstChatfrms and HikariClientChannels (lowercase channel name).
+    ''' </summary>
+    Public strChatChannelLCase As String
+    Public strChatOriginalCasingChannelName As String
+    ''' <summary>
+    ''' Card stores announced in this channel: lowercase seller nick -> store data "count-id,id,...".
+    ''' </summary>
+    Public dictionary_NewSecondList As New Dictionary(Of String, String)
+
+    Private lstChatHistory As New List(Of String)
+
+    Private Sub chatfrm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+        ' Activating this window makes its channel the shared active target.
+        formhandling.strActiveChannelOrPM_LCase = Me.strChatChannelLCase
+
+        'Remove the * from the window title
+        If Me.Text.StartsWith("*") Then Me.Text = Me.Text.TrimStart("*"c)
+
+        If Me.txtChat.CanFocus Then Me.txtChat.Focus()
+    End Sub
+
+    Private Sub chatfrm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        general.InitializeChatHistoryList(Me.lstChatHistory)
+        general.ApplyColorsToChatLoad(Me.MainFlowLayoutPanel, Me.ListView1, Me.StoresLayoutPanel, Nothing, Me.txtChat, Me.lblTopic, Me.lbLinkLabelChannelSettings)
+    End Sub
+
+    Private Sub chatfrm_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+        general.ScrollEnd2(Me.MainFlowLayoutPanel)
+    End Sub
 
     Private Async Sub chatfrm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
 
@@ -327,7 +357,7 @@ Public Class chatfrm
 
     End Sub
 
-    Private Async Sub txtChat_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Async Sub txtChat_KeyDown(sender As Object, e As KeyEventArgs) Handles txtChat.KeyDown
 
         If e.KeyCode = Keys.Return Then
             Dim strChatText As String = Me.txtChat.Text
@@ -449,7 +479,7 @@ Public Class chatfrm
 
     End Sub
 
-    Private Async Sub btnWhereIs_Click(sender As Object, e As EventArgs)
+    Private Async Sub btnWhereIs_Click(sender As Object, e As EventArgs) Handles WhereIsToolStripMenuItem.Click
 
         If general_2.bolWhereIsBusy Then
             general.CreateChatBox(Me.strChatChannelLCase, "Please wait a little before the next search request", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
@@ -507,6 +537,205 @@ Public Class chatfrm
             End If
         End If
 
+    End Sub
+
+    Private Sub lbLinkLabelChannelSettings_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lbLinkLabelChannelSettings.LinkClicked
+        ' The Channel Settings dialog holds the ban list, so it opens the same way as the ban
+        ' list button: once the list has been received.
+        Me.btnBanList_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the Channel Settings dialog (modes m/t/l, topic, ban list) for this channel. Only one
+    ''' dialog is open at a time: formhandling.ChannelDialogOpen names its channel. Operators and
+    ''' network admins can change the settings; everyone else only sees them.
+    ''' </summary>
+    Public Sub ShowChannelDialog()
+        Dim irc As HikariClient.IRCChannel = HikariClient.GetIRCChannel(Me.strChatChannelLCase)
+        If irc Is Nothing Then Exit Sub
+
+        If Not String.IsNullOrEmpty(formhandling.ChannelDialogOpen) AndAlso Not IsNothing(formhandling.channelDialog) AndAlso Not formhandling.channelDialog.IsDisposed Then
+            If String.Compare(formhandling.ChannelDialogOpen, Me.strChatChannelLCase, True) = 0 Then
+                formhandling.channelDialog.Activate()
+                Exit Sub
+            End If
+            formhandling.channelDialog.Close()
+        End If
+
+        Dim bolCanChange As Boolean = general.ClientIsOpInChannel(Me.strChatChannelLCase) Or general_2.UserIsNetworkAdmin
+        Dim dlgChannel As New channeldialogfrm
+        With dlgChannel
+            ' The dialog sends its MODE and TOPIC lines to the channel named in its Tag.
+            .Tag = Me.strChatOriginalCasingChannelName
+            .lblChannelName.Text = Me.strChatOriginalCasingChannelName
+
+            .txtTopic.ReadOnly = Not bolCanChange
+            .chkModerated.Enabled = bolCanChange
+            .chkOpsChangeTopic.Enabled = bolCanChange
+            .chkLimitUsers.Enabled = bolCanChange
+            .NumericUpDown1.Enabled = False
+            .btnRemoveBan.Enabled = bolCanChange
+
+            .strOriginalTopic = irc.strTopic
+            If IsNothing(.strOriginalTopic) Then .strOriginalTopic = String.Empty
+            .txtTopic.Text = .strOriginalTopic
+
+            If irc.ChanModes.bolModerated Then .intmValue = CheckState.Checked Else .intmValue = CheckState.Unchecked
+            If irc.ChanModes.bolTopicLock Then .inttValue = CheckState.Checked Else .inttValue = CheckState.Unchecked
+            If irc.ChanModes.bolLimit Then .intlvalue = CheckState.Checked Else .intlvalue = CheckState.Unchecked
+
+            ' The limit box only takes values between its Minimum and Maximum.
+            Dim decLimit As Decimal = irc.ChanModes.intLimit
+            If decLimit < .NumericUpDown1.Minimum Then decLimit = .NumericUpDown1.Minimum
+            If decLimit > .NumericUpDown1.Maximum Then decLimit = .NumericUpDown1.Maximum
+            .NumericUpDown1.Value = decLimit
+            .intUserLimit = CShort(decLimit)
+
+            .chkModerated.CheckState = .intmValue
+            .chkOpsChangeTopic.CheckState = .inttValue
+            .chkLimitUsers.CheckState = .intlvalue
+
+            .GetBanInfo(Me.strChatChannelLCase)
+        End With
+
+        formhandling.ChannelDialogOpen = Me.strChatChannelLCase
+        formhandling.channelDialog = dlgChannel
+        dlgChannel.Show()
+    End Sub
+
+    ''' <summary>
+    ''' True when lstBanQueueList already holds an entry ("ban|kickban #chan nick :reason") for this
+    ''' nick in this channel.
+    ''' </summary>
+    Public Function UserInBanQueue(ByVal strChannel As String, ByVal strNick As String) As Boolean
+        For Each strEntry As String In general.lstBanQueueList
+            Dim strFields() As String = strEntry.Split(" ".ToCharArray, 4)
+            If strFields.Length >= 3 AndAlso String.Compare(strFields(1), strChannel, True) = 0 AndAlso String.Compare(strFields(2), strNick, True) = 0 Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' /ban nick: bans the nick (MODE +b nick), and kicks it too when bolKickBan is set.
+    ''' </summary>
+    Public Sub BanUserNick(ByVal strChannel As String, ByVal strNick As String, ByVal bolKickBan As Boolean)
+        Me.btnBanAll_Click(strChannel, strNick, bolKickBan)
+    End Sub
+
+    ''' <summary>
+    ''' /banhost nick: queues the ban and asks the server for the user's host (USERHOST); the
+    ''' reply sets the ban on *!*@host (and kicks for a kick-ban).
+    ''' </summary>
+    Public Sub BanUserHost(ByVal strChannel As String, ByVal strNick As String, ByVal bolKickBan As Boolean)
+        If Me.UserInBanQueue(strChannel, strNick) Then Exit Sub
+        Me.btnBanAll2_Click(strChannel, strNick, bolKickBan)
+    End Sub
+
+    ''' <summary>
+    ''' Removes a seller's store link (a card store that stopped, or its seller left).
+    ''' </summary>
+    Public Sub MarketPanelRemove(ByVal strNick As String)
+        If String.IsNullOrWhiteSpace(strNick) Then Exit Sub
+        Dim strNickLCase As String = strNick.ToLower
+        Me.dictionary_NewSecondList.Remove(strNickLCase)
+        For Each ctrlStore As Control In Me.StoresLayoutPanel.Controls.Find("Store_" & strNickLCase, False)
+            Dim lnkStore As LinkLabel = TryCast(ctrlStore, LinkLabel)
+            If Not IsNothing(lnkStore) Then RemoveHandler lnkStore.Click, AddressOf Me.btnFindAllFellowCardOwners_Click
+            Me.StoresLayoutPanel.Controls.Remove(ctrlStore)
+            ctrlStore.Dispose()
+        Next
+        general.UpdateStoreListCount(Me.StoresLayoutPanel, Me.lblCardSellerCount)
+    End Sub
+
+    ''' <summary>
+    ''' Detaches the click handler of every store link; the caller then clears the store list.
+    ''' </summary>
+    Public Sub MarketRemoveAllLinkLabelHandlers()
+        For Each lnkStore As LinkLabel In Me.StoresLayoutPanel.Controls.OfType(Of LinkLabel)()
+            RemoveHandler lnkStore.Click, AddressOf Me.btnFindAllFellowCardOwners_Click
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The nick the menu acts on: the first selected in the list, without its @/+ prefix.
+    ''' </summary>
+    Private Function SelectedNickname() As String
+        If Me.ListView1.SelectedItems.Count = 0 Then Return String.Empty
+        Return general.RemoveCharacter(Me.ListView1.SelectedItems(0).Text)
+    End Function
+
+    Private Sub ContextMenuStrip1_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
+        If Me.ListView1.SelectedItems.Count = 0 Then e.Cancel = True
+    End Sub
+
+    Private Sub PrivateChatToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PrivateChatToolStripMenuItem.Click
+        Dim strNick As String = Me.SelectedNickname()
+        If String.IsNullOrEmpty(strNick) OrElse String.Compare(strNick, HikariClient.Nickname, True) = 0 Then Exit Sub
+        If Not general.Verify_Hikari_Online() Then Exit Sub
+        Dim PrivateWindow As privatechatfrm = HikariClient.OpenPrivateChatSession(strNick)
+        If Not IsNothing(PrivateWindow) Then PrivateWindow.Activate()
+    End Sub
+
+    Private Sub ViewProfileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ViewProfileToolStripMenuItem.Click
+        general.ViewProfile(Me.SelectedNickname())
+    End Sub
+
+    Private Sub HarmonizePointsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HarmonizePointsToolStripMenuItem.Click
+        If Me.txtChat.CanFocus Then Me.txtChat.Focus()
+        general.HarmonizeWithNickname(Me.SelectedNickname())
+    End Sub
+
+    Private Sub BlockToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BlockToolStripMenuItem.Click
+        Dim strNick As String = Me.SelectedNickname()
+        If String.IsNullOrEmpty(strNick) Then Exit Sub
+        If String.Compare(strNick, HikariClient.Nickname, True) = 0 Then
+            MsgBox("Cannot block yourself.", MsgBoxStyle.Exclamation, "")
+            Exit Sub
+        End If
+        ignoremodule.ShowIgnoreUserDialog(strNick)
+    End Sub
+
+    Private Sub OpToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles OpToolStripMenuItem.Click
+        Me.btnModActions_Click("+o", "op")
+    End Sub
+
+    Private Sub DeopToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DeopToolStripMenuItem.Click
+        Me.btnModActions_Click("-o", "deop")
+    End Sub
+
+    Private Sub VoiceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VoiceToolStripMenuItem.Click
+        Me.btnModActions_Click("+v", "voice")
+    End Sub
+
+    Private Sub DevoiceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DevoiceToolStripMenuItem.Click
+        Me.btnModActions_Click("-v", "devoice")
+    End Sub
+
+    Private Sub KickToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KickToolStripMenuItem.Click
+        If Me.txtChat.CanFocus Then Me.txtChat.Focus()
+        Me.btnKickAll_Click(Me.strChatOriginalCasingChannelName, "")
+    End Sub
+
+    Private Sub BanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BanToolStripMenuItem.Click
+        If Me.txtChat.CanFocus Then Me.txtChat.Focus()
+        Me.btnBanAll_Click(Me.strChatOriginalCasingChannelName, "", False)
+    End Sub
+
+    Private Sub KickBanToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles KickBanToolStripMenuItem.Click
+        If Me.txtChat.CanFocus Then Me.txtChat.Focus()
+        Me.btnBanAll_Click(Me.strChatOriginalCasingChannelName, "", True)
+    End Sub
+
+    Private Sub BanHostToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BanHostToolStripMenuItem.Click
+        If Me.txtChat.CanFocus Then Me.txtChat.Focus()
+        ' Each selected user (yourself skipped) is queued and looked up with its own USERHOST.
+        For Each itemNick As ListViewItem In Me.ListView1.SelectedItems.Cast(Of ListViewItem).Take(10).ToList()
+            If itemNick.Name <> HikariClient.NicknameLCase Then
+                Me.BanUserHost(Me.strChatOriginalCasingChannelName, itemNick.Name, False)
+            End If
+        Next
     End Sub
 
 End Class

@@ -7,6 +7,7 @@
 #   xvfb-run -a stubs/start.sh        (without one)
 # Env: HIKARI_REBUILD=1 builds again; HIKARI_HTTP_PORT / HIKARI_IRC_PORT / HIKARI_STATE_DIR /
 # HIKARI_DATA_DIR are passed to the server (the client's IRC port is its constant 6667).
+# The server log is $HIKARI_STATE_DIR/server.log (default state dir: ~/.cache/hikari-standin).
 set -u
 
 ROOT="$(cd "$(dirname "$0")/.." && pwd)"
@@ -22,22 +23,20 @@ if [ ! -f "$SERVER_EXE" ] || [ -n "${HIKARI_REBUILD:-}" ]; then
     dotnet build "$ROOT/stubs/Server/HikariServer.vbproj" -nologo -v q || exit 1
 fi
 
-# The server's working folder (certificate, log) lives outside the repo.
-MADE_STATE=""
-if [ -z "${HIKARI_STATE_DIR:-}" ]; then
-    HIKARI_STATE_DIR="$(mktemp -d -t hikari-state.XXXXXX)"
-    MADE_STATE=1
-fi
-export HIKARI_STATE_DIR
+# The server's working folder (certificate, log) lives outside the repo; the default one is kept
+# between runs so the server reuses its certificate instead of trusting a new one each time.
+export HIKARI_STATE_DIR="${HIKARI_STATE_DIR:-${XDG_CACHE_HOME:-$HOME/.cache}/hikari-standin}"
+mkdir -p "$HIKARI_STATE_DIR" || exit 1
 LOG="$HIKARI_STATE_DIR/server.log"
 
 mono "$SERVER_EXE" > "$LOG" 2>&1 &
 SERVER_PID=$!
 
+CLIENT_PID=""
 stop_server() {
+    if [ -n "$CLIENT_PID" ]; then kill "$CLIENT_PID" 2>/dev/null; fi
     kill "$SERVER_PID" 2>/dev/null
     wait "$SERVER_PID" 2>/dev/null
-    if [ -n "$MADE_STATE" ]; then rm -rf "$HIKARI_STATE_DIR"; fi
 }
 trap stop_server EXIT
 trap 'exit 130' INT TERM
@@ -61,4 +60,10 @@ grep '^ready' "$LOG"
 cd "$(dirname "$CLIENT_EXE")" || exit 1
 PROXY="http://127.0.0.1:$HTTP_PORT"
 https_proxy="$PROXY" http_proxy="$PROXY" HTTPS_PROXY="$PROXY" HTTP_PROXY="$PROXY" no_proxy="" NO_PROXY="" \
-    MONO_IOMAP=all mono Hikari.exe "$@"
+    MONO_IOMAP=all mono Hikari.exe "$@" &
+CLIENT_PID=$!
+# wait (rather than a foreground run) lets INT/TERM reach the trap at once
+wait "$CLIENT_PID"
+STATUS=$?
+CLIENT_PID=""
+exit $STATUS

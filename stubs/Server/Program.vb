@@ -46,7 +46,8 @@ Module Program
 
     ''' <summary>
     ''' openssl makes a self-signed certificate for every host in data/hosts.txt, packs it in a
-    ''' pkcs12 Mono can read, and cert-sync trusts it for the user who runs the server.
+    ''' pkcs12 Mono can read, and cert-sync trusts it for the user who runs the server. A state
+    ''' folder that already holds them keeps its certificate (delete it after changing hosts.txt).
     ''' </summary>
     Private Function MakeCertificate(strStateDir As String) As X509Certificate2
         Dim strCert As String = Path.Combine(strStateDir, "cert.pem")
@@ -54,6 +55,10 @@ Module Program
         Dim strPfx As String = Path.Combine(strStateDir, "cert.pfx")
         Dim strNames As String = String.Join(",", Store.lstHosts.Select(Function(h) "DNS:" & h))
 
+        If File.Exists(strPfx) AndAlso File.Exists(strCert) Then
+            Run("cert-sync", "--quiet --user """ & strCert & """")
+            Return New X509Certificate2(strPfx, "hikari", X509KeyStorageFlags.Exportable)
+        End If
         Run("openssl", "req -x509 -newkey rsa:2048 -nodes -days 30 -subj ""/CN=Hikari stand-in"" -keyout """ & strKey & """ -out """ & strCert &
             """ -addext ""subjectAltName=" & strNames & """ -addext ""basicConstraints=critical,CA:TRUE""")
         Run("openssl", "pkcs12 -export -in """ & strCert & """ -inkey """ & strKey & """ -out """ & strPfx &
