@@ -5,7 +5,7 @@ Imports System.Text
 
 ''' <summary>
 ''' Card, point and profile helpers of general_2. The chat, flower and login members are in
-''' general_2.vb. The web-service calls and the multi-image reply follow /notes/actions.md.
+''' general_2.vb. The web-service calls and the multi-image reply are the ones the stand-in in stubs/Server answers.
 ''' </summary>
 Partial Module general_2
 

@@ -1,5 +1,5 @@
 ' Stand-in for the chat network's web service and IRC server: blank placeholder card images made
-' at start, thumbnails of uploads, and the multi-image reply (see /work/notes/actions.md).
+' at start, thumbnails of uploads, and the multi-image reply (the format general_2.SplitMultiByte reads).
 Imports System.Drawing
 Imports System.Drawing.Imaging
 

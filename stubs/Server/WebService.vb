@@ -1,6 +1,6 @@
 ' Stand-in for the chat network's web service and IRC server: the membership.ashx and user.ashx
 ' actions. Every reply is computed from the state in Store and from the request; the reply
-' formats are the ones the client parses (see /work/notes/actions.md and /work/notes/server.md).
+' formats are the ones the client parses (src/general_2*.vb and the callers of each action).
 Imports System.Text.RegularExpressions
 
 Public Module WebService
