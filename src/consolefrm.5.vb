@@ -256,6 +256,10 @@ Partial Public Class consolefrm
 
                                 CaptchaAnswerForServer = strVerification
 
+                                ' MainConnect reads the password from its box, which it blanked
+                                ' when "Remember password" is off; the retry needs it back.
+                                txtPassword.Text = NickPassword
+
                                 ' After MainConnect, execution continues into the shared failure
                                 ' handling below. This call therefore still returns False even
                                 ' when the captcha was answered.

@@ -254,6 +254,7 @@ Partial Class consolefrm
         '
         'Panel4
         '
+        Me.Panel4.BackColor = System.Drawing.Color.MidnightBlue
         Me.Panel4.BackgroundImage = My.Resources.Resources.chattemplate_new3
         Me.Panel4.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.Panel4.Controls.Add(Me.pb_HikariCharacter)

@@ -306,6 +306,13 @@ Public Module WebService
         If acc.Status = "suspended" Then Return New HttpReply("error-suspended")
 
         acc.intFailedLogins = 0
+        ' A new sign-in replaces the client process's earlier session, so a cookie another host
+        ' still holds from it is no longer known and that host is matched to the new session.
+        If intPid > 0 Then
+            For Each strOld As String In dictSessions.Where(Function(x) x.Value.intPid = intPid).Select(Function(x) x.Key).ToList()
+                dictSessions.Remove(strOld)
+            Next
+        End If
         Dim sess As New Session With {.strToken = Guid.NewGuid().ToString("N"), .strNick = acc.Nick, .intPid = intPid}
         dictSessions(sess.strToken) = sess
         If Not lstSignedIn.Contains(acc.Nick.ToLower()) Then lstSignedIn.Add(acc.Nick.ToLower())

@@ -1,0 +1,231 @@
+Imports Hikari
+
+''' <summary>J13 flowers and J14 harmonize, against the stand-in.</summary>
+Public Class FlowerTests
+    Private Const FlowerChannel As String = "#flowertests"
+    Private Const HarmonyChannel As String = "#harmonytests"
+
+    <Fact>
+    Public Sub AdminThrowsAFlowerAndTheCatchAddsItsPoints()
+        SignInAsOper("Hanako", "hanako123", "hanakooper")
+        Using peer As New IrcPeer("Kiku")
+            Dim frm As chatfrm = JoinChannel(FlowerChannel)
+            Dim intRedBefore As Integer = Ui.Run(Function() CInt(consoleForm.lblRed.Text))
+
+            Dim frmFlower As adminsendflowerfrm = Ui.Run(Function()
+                                                              Dim f As New adminsendflowerfrm()
+                                                              f.Show()
+                                                              f.ListBox1.SelectedIndex = 5
+                                                              f.btnSendPoint.PerformClick()
+                                                              Return f
+                                                          End Function)
+            Assert.True(Ui.WaitFor(Function() Mdi.Splitter_Flower_Area.Visible))
+            Assert.Equal("A wild Red flower has appeared near the hilltop!", Ui.Run(Function() Mdi.lblFlowerDescription.Text))
+            Dim strCatch As String = Ui.Run(Function() CStr(Mdi.lblFlowerCatch.Tag))
+            Assert.NotNull(peer.WaitLine("WALLOPS :Red;A wild Red flower has appeared near the hilltop!;" & strCatch.Substring(7)))
+
+            Type(frm, strCatch)
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("The Red flower was caught and 1 point has been added to your total!")))
+            Assert.False(Ui.Run(Function() Mdi.Splitter_Flower_Area.Visible))
+            Assert.Equal(intRedBefore + 1, Ui.Run(Function() CInt(consoleForm.lblRed.Text)))
+            Ui.Run(Sub()
+                       frmFlower.Close()
+                       frm.Close()
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HarmonizeFromTheNickMenuShowsThePeersAnswer()
+        Session.SignIn("Hotaru", "hotaru123")
+        Using peer As New IrcPeer("Mikan")
+            peer.Send("JOIN " & HarmonyChannel)
+            Dim frm As chatfrm = JoinChannel(HarmonyChannel)
+            Assert.True(Ui.WaitFor(Function() frm.ListView1.Items.ContainsKey("mikan")))
+            Dim intRedBefore As Integer = Ui.Run(Function() CInt(consoleForm.lblRed.Text))
+            Ui.Run(Sub()
+                       HarmonizeAgain_timer = -1
+                       frm.ListView1.Items("mikan").Selected = True
+                       frm.HarmonizePointsToolStripMenuItem.PerformClick()
+                   End Sub)
+            Assert.NotNull(peer.WaitLine(":" & Chr(1) & "harmonizeme" & Chr(1)))
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Harmonize request sent to Mikan...")))
+
+            ' Mikan's client answers by itself: points-harmonize, then the outcome back as a CTCP.
+            Dim strAnswer As String = PeerWeb(PeerLogin("Mikan", "mikan123"), "points-harmonize", "HarmonizeUser: Hotaru")
+            Assert.StartsWith("ok-colormatch;", strAnswer)
+            Dim strText As String = strAnswer.Substring(strAnswer.IndexOf(";") + 1)
+            peer.Send("PRIVMSG Hotaru :" & Chr(1) & "HARMONIZECOLORMATCH " & strText & Chr(1))
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains(strText)))
+            Assert.True(Ui.WaitFor(Function() CInt(consoleForm.lblRed.Text) = intRedBefore + 1))
+            Ui.Run(Sub() frm.Close())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheProgramAnswersAHarmonizeRequestWithEachOutcome()
+        Session.SignIn("Tsubaki", "tsubaki123")
+        Dim frm As chatfrm = JoinChannel(HarmonyChannel)
+        ' The colour match comes last: it changes Tsubaki's points, which the other outcomes rest on.
+        For Each strCase As String In {"Yuki;totalmatch", "Ringo;nomatch", "Nazuna;permission", "Sumire;colormatch"}
+            Dim strPeer As String = strCase.Split(";"c)(0)
+            Dim strKind As String = strCase.Split(";"c)(1)
+            Using peer As New IrcPeer(strPeer)
+                Assert.Equal("ok", PeerWeb(PeerLogin(strPeer, strPeer.ToLower & "123"), "points-harmonize-prepare", "HarmonizeUser: Tsubaki"))
+                Dim intRedBefore As Integer = Ui.Run(Function() CInt(consoleForm.lblRed.Text))
+                peer.Send("PRIVMSG Tsubaki :" & Chr(1) & "HARMONIZEME" & Chr(1))
+                Dim strLine As String = peer.WaitLine(":" & Chr(1) & "harmonize" & strKind & " Harmonization between " & strPeer & " and Tsubaki: ")
+                Assert.NotNull(strLine)
+                Dim strText As String = strLine.Substring(strLine.IndexOf(" Harmonization") + 1).TrimEnd(Chr(1))
+                Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains(strText)), strText)
+                If strKind = "colormatch" Then Assert.True(Ui.WaitFor(Function() CInt(consoleForm.lblRed.Text) = intRedBefore + 1))
+            End Using
+        Next
+        Ui.Run(Sub() frm.Close())
+    End Sub
+
+    <Fact>
+    Public Sub HarmonizeRequestsThatAreRefused()
+        Session.SignIn("Tsubaki", "tsubaki123")
+        Dim frm As chatfrm = JoinChannel(HarmonyChannel)
+        Using peer As New IrcPeer("Ringo")
+            ' Answering: disabled, VIP friends only, blocked, no fresh prepare. None reaches the peer.
+            PeerWeb(PeerLogin("Ringo", "ringo123"), "points-harmonize-prepare", "HarmonizeUser: Tsubaki")
+            Dim refusals() As Action = {Sub() bolDisableHarmonization = True,
+                                        Sub()
+                                            VIP_HarmonizationList_Enabled = True
+                                            lstVIPFriends.Add("someoneelse")
+                                        End Sub,
+                                        Sub() Ignore_AddOrUpdateNick("Ringo", New IgnoreTypesStructure With {.bolHarmonization = True})}
+            For Each setRefusal As Action In refusals
+                Ui.Run(setRefusal)
+                peer.Send("PRIVMSG Tsubaki :" & Chr(1) & "HARMONIZEME" & Chr(1))
+                Assert.Null(peer.WaitLine("harmonize", 3))
+                Ui.Run(Sub()
+                           bolDisableHarmonization = False
+                           VIP_HarmonizationList_Enabled = False
+                           lstVIPFriends.Remove("someoneelse")
+                           Ignore_AddOrUpdateNick("Ringo", New IgnoreTypesStructure)
+                       End Sub)
+            Next
+            peer.Send("PRIVMSG Tsubaki :" & Chr(1) & "HARMONIZEME" & Chr(1))
+            Assert.NotNull(peer.WaitLine(Chr(1) & "harmonizenomatch "))
+            peer.Send("PRIVMSG Tsubaki :" & Chr(1) & "HARMONIZEME" & Chr(1))
+            Assert.Null(peer.WaitLine("harmonize", 3))
+
+            ' Asking: not oneself, not a nick without a profile, not twice in a row, not a blocked nick.
+            Ui.Run(Sub() HarmonizeAgain_timer = -1)
+            Ui.Run(Sub() HarmonizeWithNickname("TSUBAKI"))
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Please select a person, other than yourself, to harmonize your points with.")))
+            Ui.Run(Sub() HarmonizeWithNickname("Nobody"))
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Harmonization: Remote user: Nobody, does not have a profile. Harmonization cannot continue with this user.")))
+            Ui.Run(Sub() HarmonizeWithNickname("Ringo"))
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("A previous harmonize request has recently been sent.")))
+            Ui.Run(Sub()
+                       HarmonizeAgain_timer = -1
+                       Ignore_AddOrUpdateNick("Ringo", New IgnoreTypesStructure With {.bolHarmonization = True})
+                       HarmonizeWithNickname("Ringo")
+                       Ignore_AddOrUpdateNick("Ringo", New IgnoreTypesStructure)
+                       HarmonizeAgain_timer = -1
+                   End Sub)
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Harmonization with 'Ringo' is blocked by your request.")))
+            Assert.Null(peer.WaitLine("harmonizeme", 2))
+        End Using
+        Ui.Run(Sub() frm.Close())
+    End Sub
+
+#Region "Helpers"
+    Friend Shared ReadOnly Property Mdi As mdifrm
+        Get
+            Return Hikari.My.MyProject.Forms.mdifrm
+        End Get
+    End Property
+
+    ''' <summary>Signs in holding Ctrl, so the console asks for the special login password and the program sends OPER.</summary>
+    Friend Shared Sub SignInAsOper(strNick As String, strPassword As String, strOperPassword As String)
+        If Ui.Run(Function() HikariClient.HikariConnected AndAlso String.Equals(HikariClient.Nickname, strNick, StringComparison.OrdinalIgnoreCase) AndAlso UserIsNetworkAdmin) Then Return
+        Session.SignOut()
+        Ui.Run(Sub()
+                   consoleForm.txtNickName.Text = strNick
+                   consoleForm.txtPassword.Text = strPassword
+               End Sub)
+        Process.Start("xdotool", "mousemove 300 300 keydown Control_L").WaitForExit()
+        Try
+            Assert.True(Ui.WaitFor(Function() Control.ModifierKeys = Keys.Control, 5), "Ctrl held")
+            Ui.Run(Sub() Mdi.BeginInvoke(Sub() consoleForm.btnConnect.PerformClick()))
+            Assert.StartsWith("Special login", TakeInput(strOperPassword))
+        Finally
+            Process.Start("xdotool", "keyup Control_L").WaitForExit()
+        End Try
+        Assert.True(Ui.WaitFor(Function() HikariClient.HikariConnected AndAlso bolReadyforJoiningChannels AndAlso UserIsNetworkAdmin, 40), "signed in as oper " & strNick)
+    End Sub
+
+    ''' <summary>Waits for the program's input box, types the answer, clicks OK; returns the box's message.</summary>
+    Friend Shared Function TakeInput(strAnswer As String) As String
+        Dim strMessage As String = Nothing
+        Assert.True(Ui.WaitFor(Function()
+                                   Dim f As inputboxfrm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault()
+                                   If f Is Nothing OrElse Not f.Visible Then Return False
+                                   strMessage = f.lblMessage.Text
+                                   f.txtInput.Text = strAnswer
+                                   f.btnOK.PerformClick()
+                                   Return True
+                               End Function), "input box")
+        Return strMessage
+    End Function
+
+    Friend Shared Function JoinChannel(strChannel As String) As chatfrm
+        Ui.Run(Sub() HikariClient.cmdJoinChannel(strChannel))
+        Assert.True(Ui.WaitFor(Function() FindChatWindow(strChannel) IsNot Nothing), "joined " & strChannel)
+        Return Ui.Run(Function()
+                          Dim f As chatfrm = DirectCast(FindChatWindow(strChannel), chatfrm)
+                          f.Activate()
+                          formhandling.strActiveChannelOrPM_LCase = f.strChatChannelLCase
+                          Return f
+                      End Function)
+    End Function
+
+    ''' <summary>Types a line in a chat window and presses Enter.</summary>
+    Friend Shared Sub Type(frm As chatfrm, strText As String)
+        Ui.Run(Sub()
+                   frm.txtChat.Text = strText
+                   GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.txtChat, {New KeyEventArgs(Keys.Return)})
+               End Sub)
+    End Sub
+
+    ''' <summary>Everything the chat area of a channel window shows.</summary>
+    Friend Shared Function WindowText(frm As chatfrm) As String
+        Dim sb As New Text.StringBuilder
+        Dim walk As Action(Of Control) = Nothing
+        walk = Sub(c)
+                   For Each child As Control In c.Controls
+                       sb.AppendLine(child.Text)
+                       walk(child)
+                   Next
+               End Sub
+        walk(frm.MainFlowLayoutPanel)
+        Return sb.ToString()
+    End Function
+
+    ''' <summary>Logs a peer in to the web service with curl (its own process, so the program keeps its own session); returns the token.</summary>
+    Friend Shared Function PeerLogin(strNick As String, strPassword As String) As String
+        Dim strReply As String = Curl("-D - https://portal.example/app4/membership.ashx?action=user-login", "Authorization: Authorization " & strNick & ":" & strPassword)
+        Return Text.RegularExpressions.Regex.Match(strReply, "HikariSession=([^;\s]+)").Groups(1).Value
+    End Function
+
+    ''' <summary>A web-service call made as the peer.</summary>
+    Friend Shared Function PeerWeb(strToken As String, strAction As String, ParamArray strHeaders() As String) As String
+        Return Curl("-b HikariSession=" & strToken & " ""https://service.example/app4/user.ashx?action=" & strAction & """", strHeaders)
+    End Function
+
+    Private Shared Function Curl(strArgs As String, ParamArray strHeaders() As String) As String
+        For Each strHeader As String In strHeaders
+            strArgs = "-H """ & strHeader & """ " & strArgs
+        Next
+        Dim p As Process = Process.Start(New ProcessStartInfo("curl", "-s -k " & strArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim strOut As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return strOut
+    End Function
+#End Region
+End Class
