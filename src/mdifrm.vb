@@ -343,6 +343,7 @@ Public Class mdifrm
 
         'Reset the card level for buy/sell/trade transactions
         CardLevel = "0"
+        ReceivedCardList = False
         If CardViewerWindowOpen Then CardViewerForm.UpdateCardLevel()
 
         'Cards, flowers, profile images

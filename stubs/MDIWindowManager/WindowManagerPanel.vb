@@ -56,6 +56,7 @@ Public Class WindowManagerPanel
     Public Property TitleForeColor As Color
 
     Public Sub New()
+        Dock = DockStyle.Top 'keeps the MDI children below the strip
         Controls.Add(Strip)
     End Sub
 

@@ -70,6 +70,33 @@ Public Class ChatTests
         Return Ui.Run(Function() w.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(s) s).ToList())
     End Function
 
+    ''' <summary>Runs an action on the UI thread without waiting for it (for handlers that open a modal input box).</summary>
+    Private Shared Sub Later(a As Action)
+        Ui.Run(Sub() Application.OpenForms(0).BeginInvoke(a))
+    End Sub
+
+    ''' <summary>Answers the program's input box (InputBox2) when it comes up; returns its message.</summary>
+    Private Shared Function Answer(strText As String) As String
+        Dim strMessage As String = Nothing
+        Assert.True(Ui.WaitFor(Function()
+                                   Dim frm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault()
+                                   If frm Is Nothing OrElse Not frm.Visible Then Return False
+                                   strMessage = frm.lblMessage.Text
+                                   frm.txtInput.Text = strText
+                                   frm.btnOK.PerformClick()
+                                   Return True
+                               End Function), "input box for " & strText)
+        Return strMessage
+    End Function
+
+    ''' <summary>Selects one nick in the channel window's list, as a click does.</summary>
+    Private Shared Sub SelectNick(w As chatfrm, strNick As String)
+        Ui.Run(Sub()
+                   w.ListView1.SelectedItems.Clear()
+                   w.ListView1.Items(strNick.ToLower).Selected = True
+               End Sub)
+    End Sub
+
     ' ---- J9 channel window ---------------------------------------------------------------------
 
     <Fact>
@@ -128,7 +155,6 @@ Public Class ChatTests
             Assert.True(Ui.WaitFor(Function() general_2.Points.DownloadedAlready))
             Say(w.txtChat, "/points")
             Received(peer, "PRIVMSG " & Chan & " :My points are: Red 12, Green 6, Blue 4, Purple 2, Yellow 1")
-            Threading.Thread.Sleep(3000) : Ui.Run(Sub() w.MainFlowLayoutPanel.Refresh()) : Threading.Thread.Sleep(1000) : Diagnostics.Process.Start("import", "-window root /tmp/chatjobs-j9.png").WaitForExit() 'TEMP
             Say(w.txtChat, "/clear")
             Assert.Empty(Lines(w.MainFlowLayoutPanel))
 

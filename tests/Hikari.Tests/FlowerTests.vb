@@ -36,6 +36,84 @@ Public Class FlowerTests
     End Sub
 
     <Fact>
+    Public Sub CatchTextMustMatchTheFlower()
+        Session.SignIn("Hanako", "hanako123")
+        Using admin As New IrcPeer("Botan")
+            Dim frm As chatfrm = JoinChannel(FlowerChannel)
+            Type(frm, "/catch 700001")
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("There are no flowers around to be caught!")))
+
+            admin.Send("OPER Botan botanoper")
+            Assert.NotNull(admin.WaitLine(" 381 "))
+            Assert.Equal("ok", PeerWeb(PeerLogin("Botan", "botan123"), "flower-throw&color=yellow&secret=700001"))
+            admin.Send("WALLOPS Yellow;A small, cute Yellow flower stands there and stares at you.;700001")
+            Assert.True(Ui.WaitFor(Function() Mdi.Splitter_Flower_Area.Visible))
+            Type(frm, "/catch 700002")
+            Type(frm, "/catch700001")
+            Assert.True(Ui.WaitFor(Function() Text.RegularExpressions.Regex.Matches(WindowText(frm), "Flower catch missed. Try again!").Count = 2))
+            Assert.True(Ui.Run(Function() Mdi.Splitter_Flower_Area.Visible))
+
+            ' Any letter case, trailing spaces dropped; this catch brings Hanako to the privileges.
+            Type(frm, "/CATCH 700001  ")
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("The Yellow flower was caught and 13 points have been added to your total!")))
+            Assert.Contains("You have collected enough points to be able to edit your profile", Ui.Run(Function() WindowText(frm)))
+            Assert.True(Ui.Run(Function() HikariHasPrivileges AndAlso Not Mdi.Splitter_Flower_Area.Visible))
+            Ui.Run(Sub() frm.Close())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFlowerRunsAwayOnTheSecondMissOrAfter28Seconds()
+        Session.SignIn("Hanako", "hanako123")
+        Using admin As New IrcPeer("Botan")
+            admin.Send("OPER Botan botanoper")
+            Assert.NotNull(admin.WaitLine(" 381 "))
+            Dim frm As chatfrm = JoinChannel(FlowerChannel)
+
+            ' Never thrown over the web service, so the server refuses both catches.
+            admin.Send("WALLOPS Blue;Out of nowhere, a Blue flower shows up and stands beside you.;700002")
+            Assert.True(Ui.WaitFor(Function() Mdi.Splitter_Flower_Area.Visible))
+            Type(frm, "/catch 700002")
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Oops! I missed the flower! Try again.")))
+            Assert.True(Ui.Run(Function() Mdi.Splitter_Flower_Area.Visible))
+            Type(frm, "/catch 700002")
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Oops! I missed again, and the Blue flower ran away!")))
+            Assert.False(Ui.Run(Function() Mdi.Splitter_Flower_Area.Visible))
+
+            ' Left alone, it runs away after 28 seconds; meanwhile the throw form refuses another one.
+            admin.Send("WALLOPS Green;A Green flower has appeared from the jungle!;700003")
+            Dim dateShown As Date = Now
+            Assert.True(Ui.WaitFor(Function() Mdi.Splitter_Flower_Area.Visible))
+            Dim frmFlower As adminsendflowerfrm = Ui.Run(Function() New adminsendflowerfrm())
+            Ui.Run(Sub()
+                       frmFlower.Show()
+                       frmFlower.BeginInvoke(Sub() frmFlower.btnSendPoint.PerformClick())
+                   End Sub)
+            Assert.Equal("An existing point has already been sent!", Ui.TakeMessage())
+            Assert.True(Ui.WaitFor(Function() WindowText(frm).Contains("Oh no! The Green flower ran way!"), 40))
+            Assert.InRange((Now - dateShown).TotalSeconds, 26, 40)
+            Assert.False(Ui.Run(Function() Mdi.Splitter_Flower_Area.Visible))
+
+            Ui.Run(Sub()
+                       frmFlower.txtPointSend.Text = "A tiny Red flower!"
+                       frmFlower.BeginInvoke(Sub() frmFlower.btnSendPoint.PerformClick())
+                   End Sub)
+            Assert.Equal("Message is too short!", Ui.TakeMessage())
+
+            ' With "Don't show flowers" the band stays hidden.
+            Ui.Run(Sub() bolDontShowFlowers = True)
+            admin.Send("WALLOPS Purple;A Purple flower has appeared from the jungle!;700004")
+            Threading.Thread.Sleep(2000)
+            Assert.False(Ui.Run(Function() Mdi.Splitter_Flower_Area.Visible))
+            Ui.Run(Sub()
+                       bolDontShowFlowers = False
+                       frmFlower.Close()
+                       frm.Close()
+                   End Sub)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HarmonizeFromTheNickMenuShowsThePeersAnswer()
         Session.SignIn("Hotaru", "hotaru123")
         Using peer As New IrcPeer("Mikan")
@@ -187,6 +265,7 @@ Public Class FlowerTests
 
     ''' <summary>Types a line in a chat window and presses Enter.</summary>
     Friend Shared Sub Type(frm As chatfrm, strText As String)
+        Assert.True(Ui.WaitFor(Function() intFloodCountsSoFar < 5), "flood window")
         Ui.Run(Sub()
                    frm.txtChat.Text = strText
                    GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.txtChat, {New KeyEventArgs(Keys.Return)})
