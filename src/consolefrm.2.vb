@@ -743,6 +743,9 @@ Partial Public Class consolefrm
     Private Sub lblNickMentions_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblNickMentions.LinkClicked
         If NickMentionWindowOpen = False Then
             NickMentionForm = New nickmentionfrm
+            ' Under Mono, setting MdiParent in Load recreates the window's handle and the old one
+            ' is still painted after the form closes (the UI thread then fails); set it before Show.
+            NickMentionForm.MdiParent = mdifrm
             NickMentionForm.Show()
         End If
     End Sub

@@ -442,6 +442,8 @@ Partial Module general_2
             For Each strNick As String In strNicknames.Split(",".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
                 Dim strNickLCase As String = strNick.Trim.ToLower
                 If String.IsNullOrEmpty(strNickLCase) Then Continue For
+                ' A user whose icon is blocked keeps the default icon.
+                If IsUserIgnored(strNickLCase, IgnoreType.Icon) Then Continue For
                 If lstDownload.Contains(strNickLCase) Then Continue For
                 ' An icon on its way already is not asked for twice.
                 If lstPendingIconDownloads.Contains(strNickLCase) Then Continue For

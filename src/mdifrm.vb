@@ -271,6 +271,8 @@ Public Class mdifrm
 
         lstNickMentionCaptures.Clear()
         lstNickMentionIgnoreChannels.Clear()
+        'Keep the blocks made in this session: the list is loaded again from the settings on reconnect
+        If bolIgnoreList_SaveOnExit Then Ignore_SaveData()
         dictionary_IgnoreList.Clear()
         bolReadyforJoiningChannels = False 'Demand that the program not try to join any channel, until logged in.
         DownloadingBanList = False 'Reset to false in case it's true

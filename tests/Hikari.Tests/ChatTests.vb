@@ -17,7 +17,7 @@ Public Class ChatTests
     Private Shared Sub CloseWindows()
         Ui.Run(Sub()
                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                       If TypeOf f Is chatfrm OrElse TypeOf f Is privatechatfrm OrElse TypeOf f Is channeldialogfrm OrElse TypeOf f Is ignorefrm OrElse TypeOf f Is optionsfrm OrElse TypeOf f Is badwordlistfrm OrElse TypeOf f Is nickmentionfrm Then f.Close()
+                       If TypeOf f Is chatfrm OrElse TypeOf f Is privatechatfrm OrElse TypeOf f Is channeldialogfrm OrElse TypeOf f Is ignorefrm OrElse TypeOf f Is optionsfrm OrElse TypeOf f Is badwordlistfrm OrElse TypeOf f Is nickmentionfrm OrElse TypeOf f Is profileviewerfrm Then f.Close()
                    Next
                End Sub)
     End Sub
@@ -72,20 +72,32 @@ Public Class ChatTests
 
     ''' <summary>Runs an action on the UI thread without waiting for it (for handlers that open a modal input box).</summary>
     Private Shared Sub Later(a As Action)
-        Ui.Run(Sub() Application.OpenForms(0).BeginInvoke(a))
+        Settle()
+        arLater = Ui.Run(Function() Application.OpenForms(0).BeginInvoke(a))
+    End Sub
+
+    Private Shared arLater As IAsyncResult
+
+    ''' <summary>Waits until the action started last with Later has returned (its dialogs answered).</summary>
+    Private Shared Sub Settle()
+        If arLater IsNot Nothing Then Assert.True(Ui.WaitFor(Function() arLater.IsCompleted), "the last action has finished")
     End Sub
 
     ''' <summary>Answers the program's input box (InputBox2) when it comes up; returns its message.</summary>
     Private Shared Function Answer(strText As String) As String
         Dim strMessage As String = Nothing
+        Dim frmAnswered As inputboxfrm = Nothing
         Assert.True(Ui.WaitFor(Function()
                                    Dim frm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault()
                                    If frm Is Nothing OrElse Not frm.Visible Then Return False
                                    strMessage = frm.lblMessage.Text
                                    frm.txtInput.Text = strText
                                    frm.btnOK.PerformClick()
+                                   frmAnswered = frm
                                    Return True
                                End Function), "input box for " & strText)
+        ' Done when the action has returned or has put up its next input box.
+        Assert.True(Ui.WaitFor(Function() arLater.IsCompleted OrElse Application.OpenForms.OfType(Of inputboxfrm)().Any(Function(f) f IsNot frmAnswered AndAlso f.Visible)))
         Return strMessage
     End Function
 
@@ -95,6 +107,113 @@ Public Class ChatTests
                    w.ListView1.SelectedItems.Clear()
                    w.ListView1.Items(strNick.ToLower).Selected = True
                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Signs in as the network admin the way its owner does: holding Ctrl while clicking Sign in, so the
+    ''' program asks for the special login password and sends OPER once connected.
+    ''' </summary>
+    Private Shared Sub SignInAdmin()
+        If Ui.Run(Function() HikariClient.HikariConnected AndAlso general_2.UserIsNetworkAdmin) Then Return
+        Session.SignOut()
+        Ui.Run(Sub()
+                   consoleForm.txtNickName.Text = "NetAdmin"
+                   consoleForm.txtPassword.Text = "adminpass"
+               End Sub)
+        Diagnostics.Process.Start("xdotool", "keydown ctrl").WaitForExit()
+        Try
+            Assert.True(Ui.WaitFor(Function() Control.ModifierKeys = Keys.Control, 5), "Ctrl held")
+            Later(Sub() consoleForm.btnConnect.PerformClick())
+            Assert.Equal("Special login process password:", Answer("operpass"))
+        Finally
+            Diagnostics.Process.Start("xdotool", "keyup ctrl").WaitForExit()
+        End Try
+        Assert.True(Ui.WaitFor(Function() Control.ModifierKeys = Keys.None, 5), "Ctrl released")
+        Assert.True(Ui.WaitFor(Function() HikariClient.HikariConnected AndAlso general_2.UserIsNetworkAdmin, 40), "signed in as network admin")
+    End Sub
+
+    ''' <summary>Clicks a link label's link, as the mouse does.</summary>
+    Private Shared Sub ClickLink(lnk As LinkLabel)
+        Dim lnkTarget As LinkLabel.Link = If(lnk.Links.Count > 0, lnk.Links(0), New LinkLabel.Link())
+        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(lnk, {New LinkLabelLinkClickedEventArgs(lnkTarget)})
+    End Sub
+
+    ''' <summary>Opens Options from the console's link and returns the window.</summary>
+    Private Shared Function OpenOptions() As optionsfrm
+        Ui.Run(Sub() ClickLink(consoleForm.lblOptions))
+        Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of optionsfrm).Any()), "Options window")
+        Return Ui.Run(Function() Application.OpenForms.OfType(Of optionsfrm).First())
+    End Function
+
+    Private Shared Function PrivateWindow(strNick As String) As privatechatfrm
+        Assert.True(Ui.WaitFor(Function() HikariClient.GetPrivateChatSession(strNick) IsNot Nothing), "private window of " & strNick)
+        Return Ui.Run(Function() HikariClient.GetPrivateChatSession(strNick))
+    End Function
+
+    ''' <summary>
+    ''' Answers the file dialog that comes up (Mono's own dialog form): types the full path in its file name
+    ''' box and presses its Save/Open button.
+    ''' </summary>
+    Private Shared Sub ChooseFile(strPath As String)
+        Assert.True(Ui.WaitFor(Function()
+                                   For Each f As Form In Application.OpenForms
+                                       Dim fldOwner = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       Dim dlg = If(fldOwner Is Nothing OrElse Not f.Visible, Nothing, TryCast(fldOwner.GetValue(f), FileDialog))
+                                       If dlg Is Nothing Then Continue For
+                                       DirectCast(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), ComboBox).Text = strPath
+                                       DirectCast(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
+                                       Return True
+                                   Next
+                                   Return False
+                               End Function), "file dialog for " & strPath)
+        Settle()
+    End Sub
+
+    Private Shared bolPalIcon As Boolean
+
+    ''' <summary>
+    ''' Gives the Chatpal account an approved icon, once per run: uploaded as Chatpal through the program's
+    ''' web client (as the profile manager does), then accepted by the stand-in's review a few seconds later.
+    ''' </summary>
+    Private Shared Sub EnsurePalIcon()
+        If bolPalIcon Then Return
+        Session.SignIn("Chatpal", "chatpal123")
+        Dim bmpIcon As New Drawing.Bitmap(48, 48)
+        Dim rnd As New Random(7)
+        For x As Integer = 0 To 47
+            For y As Integer = 0 To 47
+                bmpIcon.SetPixel(x, y, If(x > 8 AndAlso x < 40 AndAlso y > 8 AndAlso y < 40, Drawing.Color.FromArgb(200, 30, 60), Drawing.Color.FromArgb(rnd.Next(256), rnd.Next(256), rnd.Next(256))))
+            Next
+        Next
+        Dim msIcon As New IO.MemoryStream
+        bmpIcon.Save(msIcon, Drawing.Imaging.ImageFormat.Png)
+        Dim content As New Net.Http.MultipartFormDataContent()
+        content.Add(New Net.Http.ByteArrayContent(msIcon.ToArray()), "ProfileImage", "File")
+        Dim reply = Ui.Run(Function() general.ASPClient.PostAsync("https://chat.example/app4/user.ashx?action=icon-submit", content)).Result
+        Assert.StartsWith("ok", reply.Headers.GetValues("UploadReply").First())
+        Assert.True(Ui.WaitFor(Function()
+                                   Dim req As New Net.Http.HttpRequestMessage(Net.Http.HttpMethod.Get, "https://chat.example/app4/user.ashx?action=icons-get")
+                                   req.Headers.Add("RequestedNicks", "Chatpal")
+                                   Dim strReply = Text.Encoding.ASCII.GetString(general.ASPClient.SendAsync(req).Result.Content.ReadAsByteArrayAsync().Result)
+                                   Return Not strReply.StartsWith("ok-multi-1-Chatpal:v:0;")
+                               End Function, 30), "Chatpal's icon accepted")
+        bolPalIcon = True
+    End Sub
+
+    ''' <summary>True when the last chat line from the nick shows the icon uploaded for Chatpal (red in the middle; the image list keeps 8-bit colour).</summary>
+    Private Shared Function LastLineHasPalIcon(pnlChat As Panel) As Boolean
+        Return Ui.Run(Function()
+                          Dim pnl = pnlChat.Controls.OfType(Of Panel).Last()
+                          Dim bmp = TryCast(pnl.Controls.OfType(Of PictureBox).Single().Image, Drawing.Bitmap)
+                          If bmp Is Nothing Then Return False
+                          Dim clr = bmp.GetPixel(bmp.Width \ 2, bmp.Height \ 2)
+                          Return clr.R > 150 AndAlso clr.G < 80 AndAlso clr.B < 110
+                      End Function)
+    End Function
+
+    ''' <summary>Raises a control's DoubleClick, as a double click does.</summary>
+    Private Shared Sub ClickDouble(ctl As Control)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
     ' ---- J9 channel window ---------------------------------------------------------------------
@@ -174,6 +293,368 @@ Public Class ChatTests
             Received(peer, "Sakura!Sakura@Sakura.users.hikari PART " & Chan)
             Assert.False(Ui.Run(Function() general.lstChatfrms.ContainsKey(Chan)))
         End Using
+        CloseWindows()
+    End Sub
+    ' ---- J10 operator actions ------------------------------------------------------------------
+
+    <Fact>
+    Public Sub OperatorActionsAndChannelSettings()
+        Const OpChan As String = "#chatops"
+        Session.SignIn("Sakura", "sakura123")
+        Dim w = JoinChannel(OpChan)
+        Using watch As New IrcPeer("Opswatch"), peer As New IrcPeer("Opspeer"), peer2 As New IrcPeer("Opspeer2")
+            For Each p In {watch, peer, peer2}
+                p.Send("JOIN " & OpChan)
+            Next
+            Assert.True(Ui.WaitFor(Function() w.lblNicknameCount.Text = "4 Chatters"))
+            Assert.Contains("@Sakura", NickList(w))
+
+            SelectNick(w, "Opspeer")
+            Ui.Run(Sub() w.OpToolStripMenuItem.PerformClick())
+            Received(watch, "MODE " & OpChan & " +o Opspeer")
+            Assert.True(Ui.WaitFor(Function() NickList(w).Contains("@Opspeer")))
+            Ui.Run(Sub() w.DeopToolStripMenuItem.PerformClick())
+            Received(watch, "MODE " & OpChan & " -o Opspeer")
+            Ui.Run(Sub() w.VoiceToolStripMenuItem.PerformClick())
+            Received(watch, "MODE " & OpChan & " +v Opspeer")
+            Assert.True(Ui.WaitFor(Function() NickList(w).Contains("+Opspeer")))
+            Ui.Run(Sub() w.DevoiceToolStripMenuItem.PerformClick())
+            Received(watch, "MODE " & OpChan & " -v Opspeer")
+            Assert.True(Ui.WaitFor(Function() NickList(w).Contains("Opspeer")))
+
+            Ui.Run(Sub() w.BanToolStripMenuItem.PerformClick())
+            Received(watch, "MODE " & OpChan & " +b opspeer!*@*")
+            Ui.Run(Sub() w.BanHostToolStripMenuItem.PerformClick())
+            Received(watch, "MODE " & OpChan & " +b *!*@Opspeer.users.hikari")
+            Later(Sub() w.KickToolStripMenuItem.PerformClick())
+            Assert.Equal("Reason for kick:", Answer("too loud"))
+            Received(watch, "KICK " & OpChan & " Opspeer :too loud")
+            AssertShows(w.MainFlowLayoutPanel, "Opspeer has been kicked by Sakura (too loud)")
+
+            Say(w.txtChat, "/ban Nobody")
+            Received(watch, "MODE " & OpChan & " +b Nobody!*@*")
+            Say(w.txtChat, "/banhost Opspeer2")
+            Received(watch, "MODE " & OpChan & " +b *!*@Opspeer2.users.hikari")
+            SelectNick(w, "Opspeer2")
+            Later(Sub() w.KickBanToolStripMenuItem.PerformClick())
+            Answer("bye")
+            Received(watch, "MODE " & OpChan & " +b opspeer2!*@*")
+            Received(watch, "KICK " & OpChan & " Opspeer2 :bye")
+            Assert.Equal({"@Sakura", "Opswatch"}, NickList(w))
+
+            ' Ban list: the Channel Settings dialog lists the bans; one is removed, modes and topic changed.
+            Ui.Run(Sub() w.btnBanList.PerformClick())
+            Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of channeldialogfrm).Any()), "channel dialog")
+            Dim dlg = Ui.Run(Function() Application.OpenForms.OfType(Of channeldialogfrm).First())
+            Dim lstBans = Ui.Run(Function() dlg.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text).ToList())
+            Assert.Equal({"opspeer!*@* Sakura", "*!*@Opspeer.users.hikari Sakura", "Nobody!*@* Sakura", "*!*@Opspeer2.users.hikari Sakura", "opspeer2!*@* Sakura"}.OrderBy(Function(x) x), lstBans.OrderBy(Function(x) x))
+            Assert.Equal(CheckState.Checked, Ui.Run(Function() dlg.chkOpsChangeTopic.CheckState))
+            Ui.Run(Sub()
+                       dlg.ListView1.Items(0).Selected = True
+                       dlg.btnRemoveBan.PerformClick()
+                   End Sub)
+            Received(watch, "MODE " & OpChan & " -b " & lstBans(0).Split(" "c)(0))
+            Assert.Equal(4, Ui.Run(Function() dlg.ListView1.Items.Count))
+            Ui.Run(Sub()
+                       dlg.chkModerated.Checked = True
+                       dlg.chkOpsChangeTopic.Checked = False
+                       dlg.chkLimitUsers.Checked = True
+                       dlg.NumericUpDown1.Value = 25
+                       dlg.txtTopic.Text = "Settings changed"
+                       dlg.btnOK.PerformClick()
+                   End Sub)
+            Received(watch, "MODE " & OpChan & " +l 25")
+            Received(watch, "MODE " & OpChan & " +m-t")
+            Received(watch, "TOPIC " & OpChan & " :Settings changed")
+            Assert.True(Ui.WaitFor(Function() w.lblTopic.Text = "Chat Topic: Settings changed"))
+            Dim modes = Ui.Run(Function() HikariClient.GetIRCChannel(OpChan).ChanModes)
+            Assert.True(modes.bolModerated AndAlso Not modes.bolTopicLock AndAlso modes.bolLimit AndAlso modes.intLimit = 25)
+        End Using
+        CloseWindows()
+    End Sub
+
+    ' ---- J11 network admin ----------------------------------------------------------------------
+
+    <Fact>
+    Public Sub NetworkAdminGlinesShunsAndFindsUsers()
+        Const AdminChan As String = "#chatadmin"
+        SignInAdmin()
+        Dim w = JoinChannel(AdminChan)
+        Assert.True(Ui.Run(Function() w.btnGLine.Visible AndAlso w.btnShun.Visible AndAlso w.WhereIsToolStripMenuItem.Available))
+        Using watch As New IrcPeer("Adminwatch"), victim As New IrcPeer("Glinepeer"), shunned As New IrcPeer("Shunpeer")
+            watch.Send("JOIN #chatelse")
+            For Each p In {watch, victim, shunned}
+                p.Send("JOIN " & AdminChan)
+            Next
+            Assert.True(Ui.WaitFor(Function() w.lblNicknameCount.Text = "4 Chatters"))
+
+            Later(Sub() w.WhereIsToolStripMenuItem.PerformClick())
+            Assert.Equal("Which nickname are you looking for?", Answer("Adminwatch"))
+            AssertShows(w.MainFlowLayoutPanel, "Adminwatch is chatting in: ")
+            Assert.Contains("#chatelse", Lines(w.MainFlowLayoutPanel).Last())
+            Assert.Contains(AdminChan, Lines(w.MainFlowLayoutPanel).Last())
+            Ui.Run(Sub() w.WhereIsToolStripMenuItem.PerformClick())
+            AssertShows(w.MainFlowLayoutPanel, "Please wait a little before the next search request")
+
+            SelectNick(w, "Glinepeer")
+            Later(Sub() w.btnGLine.PerformClick())
+            Assert.Equal("Reason for G-line", Answer("spamming"))
+            Received(victim, "ERROR :Closing Link")
+            AssertShows(w.MainFlowLayoutPanel, "G-Line added for *@Glinepeer.users.hikari")
+            AssertShows(w.MainFlowLayoutPanel, "Glinepeer has quit")
+
+            SelectNick(w, "Shunpeer")
+            Later(Sub() w.btnShun.PerformClick())
+            Assert.Equal("Reason for Shun", Answer("flooding"))
+            Assert.Equal("Shun for how long?", Answer("10m"))
+            AssertShows(w.MainFlowLayoutPanel, "Shun added for *@Shunpeer.users.hikari")
+            shunned.Send("PRIVMSG " & AdminChan & " :can anyone hear me")
+            watch.Send("PRIVMSG " & AdminChan & " :after the shun")
+            AssertShows(w.MainFlowLayoutPanel, "<Adminwatch> after the shun")
+            Assert.DoesNotContain(Lines(w.MainFlowLayoutPanel), Function(l) l.Contains("can anyone hear me"))
+        End Using
+        CloseWindows()
+    End Sub
+
+    ' ---- J12 private chat -----------------------------------------------------------------------
+
+    <Fact>
+    Public Sub PrivateChatOpensTalksAndObeysOptions()
+        Session.SignIn("Sakura", "sakura123")
+        Using pal As New IrcPeer("Chatpal"), other As New IrcPeer("Pmpeer")
+            pal.Send("PRIVMSG Sakura :hello there")
+            Dim pw = PrivateWindow("chatpal")
+            AssertShows(pw.MainFlowLayoutPanel, "<Chatpal> hello there")
+            Assert.Equal("Chatpal", Ui.Run(Function() pw.lblRemoteNickname.Text))
+            Say(pw.txtChat, "hi back")
+            Received(pal, "PRIVMSG Chatpal :hi back")
+            Say(pw.txtChat, "/me smiles")
+            Received(pal, "PRIVMSG Chatpal :" & Chr(1) & "ACTION smiles" & Chr(1))
+            pal.Send("PRIVMSG Sakura :" & Chr(1) & "ACTION bows" & Chr(1))
+            AssertShows(pw.MainFlowLayoutPanel, "* Chatpal bows")
+
+            ' The window's links: view profile, harmonize, block.
+            Ui.Run(Sub() ClickLink(pw.LinkLabel1))
+            Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of profileviewerfrm).Any(Function(f) f.txtProfileDescription.Text = "Chat tests: the private-chat partner.")), "profile of Chatpal")
+            Ui.Run(Sub()
+                       pw.Activate()
+                       ClickLink(pw.LinkLabel2)
+                   End Sub)
+            Received(pal, "PRIVMSG Chatpal :" & Chr(1) & "harmonizeme" & Chr(1))
+            AssertShows(pw.MainFlowLayoutPanel, "Harmonize request sent to Chatpal...")
+            Ui.Run(Sub() ClickLink(pw.lblLinkLabelBlock))
+            Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of ignorefrm).Any(Function(f) f.lblIgnoreNickname.Text = "Chatpal")), "block dialog")
+            Ui.Run(Sub() Application.OpenForms.OfType(Of ignorefrm).First().btnCancel.PerformClick())
+
+            ' From the nick menu of a channel.
+            other.Send("JOIN " & Chan)
+            Dim w = JoinChannel(Chan)
+            SelectNick(w, "Pmpeer")
+            Ui.Run(Sub() w.PrivateChatToolStripMenuItem.PerformClick())
+            Dim pw2 = PrivateWindow("pmpeer")
+            Say(pw2.txtChat, "psst")
+            Received(other, "PRIVMSG Pmpeer :psst")
+            Ui.Run(Sub() pw2.Close())
+
+            ' Options: private messages disabled (with notice), then only from VIP friends.
+            Dim opt = OpenOptions()
+            Ui.Run(Sub()
+                       opt.chkDisablePrivateMessages.Checked = True
+                       opt.chkNotifyDisablePM.Checked = True
+                       opt.btnOK.PerformClick()
+                   End Sub)
+            Ui.Run(Sub() w.Activate())
+            other.Send("PRIVMSG Sakura :are you there")
+            AssertShows(w.MainFlowLayoutPanel, "Pmpeer tried to send you a private message, but private messages are disabled (Options).")
+            opt = OpenOptions()
+            Ui.Run(Sub()
+                       opt.chkDisablePrivateMessages.Checked = False
+                       opt.chkNotifyDisablePM.Checked = False
+                       opt.chkPrivateFromFriendsOnly.Checked = True
+                       opt.TabControl1.SelectedTab = opt.tabVIPFriends
+                   End Sub)
+            Later(Sub() opt.btnAddVIP.PerformClick())
+            Answer("Chatpal")
+            Ui.Run(Sub() opt.btnOK.PerformClick())
+            Assert.Equal({"chatpal"}, Ui.Run(Function() general_2.lstVIPFriends.ToArray()))
+            other.Send("PRIVMSG Sakura :only friends?")
+            pal.Send("PRIVMSG Sakura :friend here")
+            AssertShows(pw.MainFlowLayoutPanel, "<Chatpal> friend here")
+            Assert.Null(Ui.Run(Function() HikariClient.GetPrivateChatSession("pmpeer")))
+
+            opt = OpenOptions()
+            Ui.Run(Sub()
+                       opt.chkPrivateFromFriendsOnly.Checked = False
+                       opt.TabControl1.SelectedTab = opt.tabVIPFriends
+                       opt.VIPListBox.SelectedIndex = 0
+                   End Sub)
+            Later(Sub() opt.btnRemoveSelection.PerformClick())
+            Assert.Equal("Do you wish to remove 'chatpal' from your VIP list?", Ui.TakeMessage(DialogResult.Yes))
+            Ui.Run(Sub() opt.btnOK.PerformClick())
+            Assert.Empty(Ui.Run(Function() general_2.lstVIPFriends.ToArray()))
+        End Using
+        Ui.Run(Sub() timervariables.HarmonizeAgain_timer = -1)
+        CloseWindows()
+    End Sub
+
+    ' ---- J19 save a chat ------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub SavesAChatToATextFile()
+        Session.SignIn("Sakura", "sakura123")
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "chatjobs-" & Guid.NewGuid().ToString("N") & ".txt")
+        Using pal As New IrcPeer("Chatpal")
+            pal.Send("PRIVMSG Sakura :a line to keep")
+            Dim pw = PrivateWindow("chatpal")
+            AssertShows(pw.MainFlowLayoutPanel, "<Chatpal> a line to keep")
+            Say(pw.txtChat, "kept too")
+            Later(Sub() ClickLink(pw.LinkLabel3))
+            ChooseFile(strFile)
+            AssertShows(pw.MainFlowLayoutPanel, "Chat session saved to: " & strFile)
+        End Using
+        Dim strSaved As String = IO.File.ReadAllText(strFile)
+        IO.File.Delete(strFile)
+        Assert.StartsWith("Date saved to file: ", strSaved)
+        Assert.Matches("\n\S+( [AP]M)? <Chatpal> a line to keep\r?\n\S+( [AP]M)? <Sakura> kept too", strSaved)
+        CloseWindows()
+    End Sub
+
+    ' ---- J16 My Mentions ------------------------------------------------------------------------
+
+    Private Shared Function OpenMentions() As nickmentionfrm
+        Ui.Run(Sub() ClickLink(consoleForm.lblNickMentions))
+        Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of nickmentionfrm).Any()), "My Mentions window")
+        Return Ui.Run(Function() Application.OpenForms.OfType(Of nickmentionfrm).First())
+    End Function
+
+    <Fact>
+    Public Sub MyMentionsLogsMentionsAndCaptureWords()
+        Session.SignIn("Sakura", "sakura123")
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "chatjobs-" & Guid.NewGuid().ToString("N") & ".txt")
+        Using peer As New IrcPeer("Mentionpeer")
+            peer.Send("JOIN " & Chan)
+            peer.Send("JOIN #chatquiet")
+            Dim w = JoinChannel(Chan)
+            JoinChannel("#chatquiet")
+
+            Dim nm = OpenMentions()
+            Ui.Run(Sub() nm.chkEnableNickLogging.Checked = True)
+            Later(Sub() ClickLink(nm.lblAdditionalCaptures))
+            Assert.Equal("Words to capture in chat. Separate with commas.", Answer("Sailor , Moon"))
+            Later(Sub() ClickLink(nm.lblIgnoreChannels))
+            Assert.Equal("Channels to ignore when capturing words. Separate with commas.", Answer("chatquiet"))
+            Assert.Equal({"sailor", "moon"}, Ui.Run(Function() general_2.lstNickMentionCaptures.ToArray()))
+            Assert.Equal({"#chatquiet"}, Ui.Run(Function() general_2.lstNickMentionIgnoreChannels.ToArray()))
+            Ui.Run(Sub() nm.Close())
+
+            Dim intUnread As Integer = Ui.Run(Function() general_2.intNickMentionUnreadCounter)
+            peer.Send("PRIVMSG " & Chan & " :hi SAKURA!")
+            peer.Send("PRIVMSG " & Chan & " :nothing for you")
+            peer.Send("PRIVMSG #chatquiet :sakura, in the quiet room")
+            peer.Send("PRIVMSG " & Chan & " :a sailor passes by")
+            AssertShows(w.MainFlowLayoutPanel, "<Mentionpeer> a sailor passes by")
+            Assert.Equal(intUnread + 2, Ui.Run(Function() general_2.intNickMentionUnreadCounter))
+
+            nm = OpenMentions()
+            Assert.Equal(0, Ui.Run(Function() general_2.intNickMentionUnreadCounter))
+            Dim lstRows = Ui.Run(Function() nm.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text & " " & i.SubItems(2).Text & " " & i.SubItems(3).Text).ToList())
+            Assert.Equal({"#chattests Mentionpeer a sailor passes by", "#chattests Mentionpeer hi SAKURA!"}, lstRows.Take(2))
+            Assert.Equal("Message (" & lstRows.Count & ")", Ui.Run(Function() nm.ListView1.Columns(3).Text))
+            Ui.Run(Sub() nm.ListView1.Items(1).Selected = True)
+            Dim strLine As String = Ui.Run(Function() nm.txtMessage.Text)
+            Assert.Matches("^\(.+\) \(#chattests\) <Mentionpeer> hi SAKURA!$", strLine)
+            Later(Sub() ClickLink(nm.lblSaveLog))
+            ChooseFile(strFile)
+            Assert.True(Ui.WaitFor(Function() IO.File.Exists(strFile)))
+            Assert.Equal(strLine, IO.File.ReadAllText(strFile))
+            IO.File.Delete(strFile)
+
+            Ui.Run(Sub() nm.chkEnableNickLogging.Checked = False)
+            Later(Sub() ClickLink(nm.lblAdditionalCaptures))
+            Answer("")
+            Later(Sub() ClickLink(nm.lblIgnoreChannels))
+            Answer("")
+            Assert.Empty(Ui.Run(Function() general_2.lstNickMentionCaptures.ToArray()))
+        End Using
+        CloseWindows()
+    End Sub
+
+    ' ---- J17 blocks -----------------------------------------------------------------------------
+
+    <Fact>
+    Public Sub BlocksAreObeyedAndSaved()
+        EnsurePalIcon()
+        Session.SignIn("Sakura", "sakura123")
+        Using pal As New IrcPeer("Chatpal"), watch As New IrcPeer("Blockwatch")
+            pal.Send("JOIN " & Chan)
+            watch.Send("JOIN " & Chan)
+            Dim w = JoinChannel(Chan)
+            pal.Send("PRIVMSG " & Chan & " :with my icon")
+            AssertShows(w.MainFlowLayoutPanel, "<Chatpal> with my icon")
+            Assert.True(Ui.WaitFor(Function() cardsmdl.IconsCache.Images.ContainsKey("chatpal")))
+            pal.Send("PRIVMSG " & Chan & " :icon again")
+            AssertShows(w.MainFlowLayoutPanel, "<Chatpal> icon again")
+            Assert.True(LastLineHasPalIcon(w.MainFlowLayoutPanel))
+
+            ' Block everything from Chatpal through the nick menu.
+            SelectNick(w, "Chatpal")
+            Ui.Run(Sub() w.BlockToolStripMenuItem.PerformClick())
+            Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of ignorefrm).Any(Function(f) f.lblIgnoreNickname.Text = "Chatpal")), "block dialog")
+            Ui.Run(Sub()
+                       Dim dlg = Application.OpenForms.OfType(Of ignorefrm).First()
+                       dlg.chkNoPublicMessages.Checked = True
+                       dlg.chkNoPrivateMessages.Checked = True
+                       dlg.chkNoHarmonization.Checked = True
+                       dlg.chkNoIcon.Checked = True
+                       dlg.btnOK.PerformClick()
+                   End Sub)
+            pal.Send("PRIVMSG " & Chan & " :you cannot read me")
+            pal.Send("PRIVMSG Sakura :nor in private")
+            pal.Send("PART " & Chan)
+            pal.Send("JOIN " & Chan)
+            watch.Send("PRIVMSG " & Chan & " :still here")
+            AssertShows(w.MainFlowLayoutPanel, "<Blockwatch> still here")
+            Assert.DoesNotContain(Lines(w.MainFlowLayoutPanel), Function(l) l.Contains("you cannot read me"))
+            Assert.Null(Ui.Run(Function() HikariClient.GetPrivateChatSession("chatpal")))
+            Assert.False(Ui.Run(Function() cardsmdl.IconsCache.Images.ContainsKey("chatpal")))
+            SelectNick(w, "Chatpal")
+            Ui.Run(Sub()
+                       w.Activate()
+                       w.HarmonizePointsToolStripMenuItem.PerformClick()
+                   End Sub)
+            AssertShows(w.MainFlowLayoutPanel, "Harmonization with 'Chatpal' is blocked by your request.")
+
+            ' The block is listed in Options and kept when signing in again.
+            Dim opt = OpenOptions()
+            Assert.Equal({"chatpal", "Blocked", "Blocked", "Blocked", "Blocked"}, Ui.Run(Function() opt.lvBlocks.Items("chatpal").SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(i) i.Text).ToArray()))
+            Ui.Run(Sub() opt.btnCancel.PerformClick())
+            Session.SignOut()
+            Session.SignIn("Sakura", "sakura123")
+            Assert.Contains("chatpal;0123", Ui.Run(Function() Hikari.My.Settings.IgnoreCodes.Cast(Of String).ToArray()))
+            Assert.True(Ui.Run(Function() ignoremodule.IsUserIgnored("chatpal", ignoremodule.IgnoreType.PublicType)))
+
+            ' Unblocked from Options: nothing checked removes the block.
+            opt = OpenOptions()
+            Ui.Run(Sub()
+                       opt.TabControl1.SelectedTab = opt.tabBlockedUsers
+                       opt.lvBlocks.Items("chatpal").Selected = True
+                       ClickDouble(opt.lvBlocks)
+                   End Sub)
+            Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of ignorefrm).Any()), "block dialog from Options")
+            Ui.Run(Sub()
+                       Dim dlg = Application.OpenForms.OfType(Of ignorefrm).First()
+                       Assert.True(dlg.chkNoIcon.Checked)
+                       dlg.chkNoPublicMessages.Checked = False
+                       dlg.chkNoPrivateMessages.Checked = False
+                       dlg.chkNoHarmonization.Checked = False
+                       dlg.chkNoIcon.Checked = False
+                       dlg.btnOK.PerformClick()
+                   End Sub)
+            Assert.Equal(0, Ui.Run(Function() opt.lvBlocks.Items.Count))
+            Ui.Run(Sub() opt.btnOK.PerformClick())
+            Assert.False(Ui.Run(Function() ignoremodule.IsUserIgnored("chatpal", ignoremodule.IgnoreType.PublicType)))
+        End Using
+        Ui.Run(Sub() timervariables.HarmonizeAgain_timer = -1)
         CloseWindows()
     End Sub
 End Class

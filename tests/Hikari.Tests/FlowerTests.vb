@@ -242,13 +242,15 @@ Public Class FlowerTests
     Friend Shared Function TakeInput(strAnswer As String) As String
         Dim strMessage As String = Nothing
         Assert.True(Ui.WaitFor(Function()
-                                   Dim f As inputboxfrm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault()
-                                   If f Is Nothing OrElse Not f.Visible Then Return False
+                                   ' A box just answered may still be showing while it closes.
+                                   Dim f As inputboxfrm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault(Function(x) x.Visible AndAlso x.Tag Is Nothing)
+                                   If f Is Nothing Then Return False
+                                   f.Tag = "answered"
                                    strMessage = f.lblMessage.Text
                                    f.txtInput.Text = strAnswer
                                    f.btnOK.PerformClick()
                                    Return True
-                               End Function), "input box")
+                               End Function), "input box " & strAnswer)
         Return strMessage
     End Function
 
