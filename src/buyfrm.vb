@@ -305,7 +305,7 @@ Public Class buyfrm
 
                     Dim MyStruct As ExtractedData = ExtractPurchaseData(contentBuy)
 
-                    If IsNothing(MyStruct) Then
+                    If IsNothing(MyStruct.FullSizeImage) Then
                         AlterStatusTextForCard(strCardID, "Purchase error. Try re-opening this window.")
                         bolDisableButton = True
                     Else

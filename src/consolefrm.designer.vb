@@ -215,7 +215,8 @@ Partial Class consolefrm
         Me.lblAdLink1.TabIndex = 1
         Me.lblAdLink1.TabStop = True
         Me.lblAdLink1.Text = "www.sample-portal.example"
-        Me.lblAdLink1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        'Mono draws no link text when it is centred; left-aligned it shows and can be clicked.
+        Me.lblAdLink1.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'lblAdMessage1
         '

@@ -163,6 +163,14 @@ Public Module WebService
         Return DateTime.Now.ToString("yyyy-MM-dd")
     End Function
 
+    ''' <summary>
+    ''' The date of a submission message. No "-" in it: the client takes a card message's date up to the first "-"
+    ''' after "card-accepted-" and the card name from the rest.
+    ''' </summary>
+    Private Function SubmissionDate() As String
+        Return DateTime.Now.ToString("yyyy'/'MM'/'dd")
+    End Function
+
     Private Function Clean(strText As String) As String
         If strText Is Nothing Then Return ""
         Return strText.Replace(",", " ").Replace(";", " ").Replace(vbCr, " ").Replace(vbLf, " ")
@@ -252,12 +260,12 @@ Public Module WebService
                     If acc.bytIconPending IsNot p.bytData Then Continue For
                     acc.bytIcon = acc.bytIconPending
                     acc.bytIconPending = Nothing
-                    acc.lstSubmissions.Add("icon-accepted-" & Today())
+                    acc.lstSubmissions.Add("icon-accepted-" & SubmissionDate())
                 Case "image"
                     Dim img As ProfileImage = acc.lstImages.FirstOrDefault(Function(x) x.intNumber = p.intImageNumber)
                     If img Is Nothing Then Continue For
                     img.bolVerified = True
-                    acc.lstSubmissions.Add("profileimage-accepted-" & Today())
+                    acc.lstSubmissions.Add("profileimage-accepted-" & SubmissionDate())
                 Case "card"
                     Dim intCategory As Integer = dictCategories.FirstOrDefault(Function(kv) String.Compare(kv.Value, p.strCategory, True) = 0).Key
                     If intCategory = 0 Then
@@ -269,7 +277,7 @@ Public Module WebService
                         .strUploadedBy = acc.Nick, .strBrand = p.strBrand, .strCopyright = p.strCopyright,
                         .bytFull = p.bytData, .bytThumb = Images.MakeThumbnail(p.bytData, 128)}
                     dictCards(c.intID) = c
-                    acc.lstSubmissions.Add("card-accepted-" & Today() & "-" & p.strCardName)
+                    acc.lstSubmissions.Add("card-accepted-" & SubmissionDate() & "-" & p.strCardName)
             End Select
             Console.WriteLine("review accepted " & p.strKind & " of " & acc.Nick)
         Next

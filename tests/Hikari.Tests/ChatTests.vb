@@ -220,13 +220,14 @@ Public Class ChatTests
 
     <Fact>
     Public Sub ChannelWindowSendsReceivesAndListsNicks()
+        EnsurePalIcon()
         Session.SignIn("Sakura", "sakura123")
-        Using peer As New IrcPeer("Chatpeer")
+        Using peer As New IrcPeer("Chatpal")
             peer.Send("JOIN " & Chan)
             peer.Send("TOPIC " & Chan & " :Welcome to the tests")
             Received(peer, " TOPIC ")
             Dim w = JoinChannel(Chan)
-            Assert.Equal({"@Chatpeer", "Sakura"}, NickList(w))
+            Assert.Equal({"@Chatpal", "Sakura"}, NickList(w))
             Assert.Equal("2 Chatters", Ui.Run(Function() w.lblNicknameCount.Text))
             Assert.Equal("Chat Topic: Welcome to the tests", Ui.Run(Function() w.lblTopic.Text))
 
@@ -238,17 +239,17 @@ Public Class ChatTests
             AssertShows(w.MainFlowLayoutPanel, "* Sakura waves")
 
             peer.Send("PRIVMSG " & Chan & " :hi Sakura")
-            AssertShows(w.MainFlowLayoutPanel, "<Chatpeer> hi Sakura")
+            AssertShows(w.MainFlowLayoutPanel, "<Chatpal> hi Sakura")
             peer.Send("MODE " & Chan & " +v Sakura")
             Assert.True(Ui.WaitFor(Function() NickList(w).Contains("+Sakura")))
-            AssertShows(w.MainFlowLayoutPanel, "Chatpeer sets mode: +v Sakura")
+            AssertShows(w.MainFlowLayoutPanel, "Chatpal sets mode: +v Sakura")
 
             Using peer2 As New IrcPeer("Chatpeer2")
                 peer2.Send("JOIN " & Chan)
                 AssertShows(w.MainFlowLayoutPanel, "Chatpeer2 has joined " & Chan)
                 Assert.True(Ui.WaitFor(Function() w.lblNicknameCount.Text = "3 Chatters"))
                 peer.Send("KICK " & Chan & " Chatpeer2 :out")
-                AssertShows(w.MainFlowLayoutPanel, "Chatpeer2 has been kicked by Chatpeer (out)")
+                AssertShows(w.MainFlowLayoutPanel, "Chatpeer2 has been kicked by Chatpal (out)")
                 peer2.Send("JOIN " & Chan)
                 Assert.True(Ui.WaitFor(Function() w.lblNicknameCount.Text = "3 Chatters"))
                 peer2.Send("PART " & Chan & " :later")
@@ -277,10 +278,10 @@ Public Class ChatTests
             Say(w.txtChat, "/clear")
             Assert.Empty(Lines(w.MainFlowLayoutPanel))
 
-            ' The icon beside a line: the default icon for a user without one.
+            ' The user's icon beside the line.
             peer.Send("PRIVMSG " & Chan & " :again")
-            AssertShows(w.MainFlowLayoutPanel, "<Chatpeer> again")
-            Assert.True(Ui.Run(Function() w.MainFlowLayoutPanel.Controls.OfType(Of Panel).Last().Controls.OfType(Of PictureBox).Single().Image IsNot Nothing))
+            AssertShows(w.MainFlowLayoutPanel, "<Chatpal> again")
+            Assert.True(LastLineHasPalIcon(w.MainFlowLayoutPanel))
 
             ' Nick menu: the op items only for operators.
             Assert.False(Ui.Run(Function() w.KickToolStripMenuItem.Available))
@@ -490,6 +491,7 @@ Public Class ChatTests
                    End Sub)
             Later(Sub() opt.btnRemoveSelection.PerformClick())
             Assert.Equal("Do you wish to remove 'chatpal' from your VIP list?", Ui.TakeMessage(DialogResult.Yes))
+            Settle()
             Ui.Run(Sub() opt.btnOK.PerformClick())
             Assert.Empty(Ui.Run(Function() general_2.lstVIPFriends.ToArray()))
         End Using
@@ -619,6 +621,7 @@ Public Class ChatTests
             Assert.False(Ui.Run(Function() cardsmdl.IconsCache.Images.ContainsKey("chatpal")))
             SelectNick(w, "Chatpal")
             Ui.Run(Sub()
+                       timervariables.HarmonizeAgain_timer = -1
                        w.Activate()
                        w.HarmonizePointsToolStripMenuItem.PerformClick()
                    End Sub)
@@ -655,6 +658,256 @@ Public Class ChatTests
             Assert.False(Ui.Run(Function() ignoremodule.IsUserIgnored("chatpal", ignoremodule.IgnoreType.PublicType)))
         End Using
         Ui.Run(Sub() timervariables.HarmonizeAgain_timer = -1)
+        CloseWindows()
+    End Sub
+
+    ' ---- J18 Options ----------------------------------------------------------------------------
+
+    Private Shared Function NoticeBackColors(w As chatfrm) As List(Of Drawing.Color)
+        Return Ui.Run(Function() w.MainFlowLayoutPanel.Controls.OfType(Of Panel).Where(Function(p) CStr(p.Tag) = "Notice").Select(Function(p) p.BackColor).ToList())
+    End Function
+
+    <Fact>
+    Public Sub OptionsChangeOpenWindowsAndFilterWords()
+        Session.SignIn("Sakura", "sakura123")
+        Dim strImage As String = IO.Path.Combine(IO.Path.GetTempPath(), "chatjobs-" & Guid.NewGuid().ToString("N") & ".png")
+        Using bmp As New Drawing.Bitmap(64, 64)
+            bmp.Save(strImage, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Using peer As New IrcPeer("Optpeer")
+            peer.Send("JOIN " & Chan)
+            Dim w = JoinChannel(Chan)
+            Assert.NotEmpty(NoticeBackColors(w))
+
+            Dim opt = OpenOptions()
+            ' Colours: the notices' background made transparent.
+            Ui.Run(Sub()
+                       opt.TabControl1.SelectedTab = opt.tabColors
+                       opt.btnNoticeBackcolor.PerformClick()
+                       opt.TransparentToolStripMenuItem.PerformClick()
+                       opt.btnChangeChatBackgroundImage.PerformClick()
+                   End Sub)
+            ' A background image for the chat.
+            Later(Sub() opt.BrowseForFileToolStripMenuItem.PerformClick())
+            ChooseFile(strImage)
+            ' Joins no longer shown; the word filter on, with a word added to its list.
+            Ui.Run(Sub()
+                       opt.chkShowJoins.Checked = False
+                       opt.chkWordFilterEnabled.Checked = True
+                       opt.TabControl1.SelectedTab = opt.tabBadWordFilter
+                       opt.btnEditBadWords.PerformClick()
+                   End Sub)
+            Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of badwordlistfrm).Any()), "word filter list")
+            Ui.Run(Sub()
+                       Dim bw = Application.OpenForms.OfType(Of badwordlistfrm).First()
+                       bw.txtNewWord.Text = "Pudding"
+                       bw.btnAdd.PerformClick()
+                       Assert.Equal("pudding", CStr(bw.lstBadWords.SelectedItem))
+                       bw.btnOK.PerformClick()
+                       opt.btnOK.PerformClick()
+                   End Sub)
+            Assert.All(NoticeBackColors(w), Sub(c) Assert.Equal(Drawing.Color.Transparent, c))
+            Assert.NotNull(Ui.Run(Function() w.MainFlowLayoutPanel.BackgroundImage))
+            peer.Send("PRIVMSG " & Chan & " :I love PUDDING")
+            AssertShows(w.MainFlowLayoutPanel, "<Optpeer> I love *******")
+            Using peer2 As New IrcPeer("Optpeer2")
+                peer2.Send("JOIN " & Chan)
+                Assert.True(Ui.WaitFor(Function() w.lblNicknameCount.Text = "3 Chatters"))
+            End Using
+            Assert.DoesNotContain(Lines(w.MainFlowLayoutPanel), Function(l) l.Contains("Optpeer2 has joined"))
+
+            ' Back as they were: colours restored, no image, joins shown, the word taken out, the filter off.
+            opt = OpenOptions()
+            Later(Sub()
+                      opt.TabControl1.SelectedTab = opt.tabColors
+                      opt.RestoreButton.PerformClick()
+                  End Sub)
+            Assert.Equal("Restore Hikari colors to what they were originally?", Ui.TakeMessage(DialogResult.Yes))
+            Settle()
+            Ui.Run(Sub()
+                       opt.NoImageToolStripMenuItem.PerformClick()
+                       opt.chkShowJoins.Checked = True
+                       opt.chkWordFilterEnabled.Checked = False
+                       opt.TabControl1.SelectedTab = opt.tabBadWordFilter
+                       opt.btnEditBadWords.PerformClick()
+                       Dim bw = Application.OpenForms.OfType(Of badwordlistfrm).First()
+                       bw.lstBadWords.SelectedItem = "pudding"
+                       bw.btnRemove.PerformClick()
+                       bw.btnOK.PerformClick()
+                       opt.btnOK.PerformClick()
+                   End Sub)
+            Assert.All(NoticeBackColors(w), Sub(c) Assert.Equal(Drawing.Color.Orange, c))
+            Assert.Null(Ui.Run(Function() w.MainFlowLayoutPanel.BackgroundImage))
+            Assert.DoesNotContain("pudding", Ui.Run(Function() general_2.BadWordLst.ToArray()))
+        End Using
+        IO.File.Delete(strImage)
+        CloseWindows()
+    End Sub
+
+    ' ---- rules the jobs rest on -----------------------------------------------------------------
+
+    ''' <summary>Hands a server line to the program's IRC line handler, as its read loop does.</summary>
+    Private Shared Sub FromServer(strLine As String)
+        Ui.Run(Sub() GetType(HikariClient).GetMethod("HandleServerLine", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {strLine}))
+    End Sub
+
+    <Fact>
+    Public Sub ServerLinesAreAppliedToTheChannel()
+        Const RuleChan As String = "#chatrules"
+        Session.SignIn("Sakura", "sakura123")
+        Dim w = JoinChannel(RuleChan)
+        Dim irc = Ui.Run(Function() HikariClient.GetIRCChannel(RuleChan))
+        ' Names: ~ & @ % ! make an operator, + a voice.
+        FromServer(":irc.hikari 353 Sakura = #chatrules :~Owner &Admin %Half !Bang +Voice @+Both Plain")
+        Assert.Equal("Owner:o Admin:o Half:o Bang:o Voice:v Both:ov Plain:", Ui.Run(Function() String.Join(" ", irc.dictionary_Users.Values.Where(Function(u) u.strNickOriginalCase <> "Sakura").Select(Function(u) u.strNickOriginalCase & ":" & If(u.HasOpStatus, "o", "") & If(u.HasVoiceStatus, "v", "")))))
+        ' A mode line: o v b k take their argument in order, l and L only when set.
+        FromServer(":Op!op@op.users.hikari MODE #chatrules +ov-o+bkl+mt Sakura Sakura Sakura *!*@bad.host key 7")
+        Assert.Contains("+Sakura", NickList(w))
+        Assert.Equal("m t l7 *!*@bad.host/Op", Ui.Run(Function() If(irc.ChanModes.bolModerated, "m", "-") & " " & If(irc.ChanModes.bolTopicLock, "t", "-") & " " & If(irc.ChanModes.bolLimit, "l" & irc.ChanModes.intLimit, "-") & " " & String.Join(",", irc.lstBanList.Select(Function(b) b.strBanInfo & "/" & b.strBannedByNick))))
+        FromServer(":Op!op@op.users.hikari MODE #chatrules -l+L-m-b #other *!*@bad.host")
+        Assert.Equal("- t - ", Ui.Run(Function() If(irc.ChanModes.bolModerated, "m", "-") & " " & If(irc.ChanModes.bolTopicLock, "t", "-") & " " & If(irc.ChanModes.bolLimit, "l", "-") & " " & String.Join(",", irc.lstBanList.Select(Function(b) b.strBanInfo))))
+        ' The current modes (324) replace what was known; a ban list entry (367) keeps the setter's nick.
+        FromServer(":irc.hikari 324 Sakura #chatrules +ml 12")
+        FromServer(":irc.hikari 367 Sakura #chatrules *!*@x.host Op!op@op.users.hikari 1700000000")
+        Assert.Equal("m - l12 *!*@x.host/Op", Ui.Run(Function() If(irc.ChanModes.bolModerated, "m", "-") & " " & If(irc.ChanModes.bolTopicLock, "t", "-") & " " & If(irc.ChanModes.bolLimit, "l" & irc.ChanModes.intLimit, "-") & " " & String.Join(",", irc.lstBanList.Select(Function(b) b.strBanInfo & "/" & b.strBannedByNick))))
+
+        ' A channel notice shows as -nick- text; a seller's sold notice and other CTCPs do not show.
+        Ui.Run(Sub() w.Activate())
+        FromServer(":Seller!s@s.users.hikari NOTICE #chatrules :sold12")
+        FromServer(":Peer!p@p.users.hikari PRIVMSG #chatrules :" & Chr(1) & "VERSION" & Chr(1))
+        FromServer(":Peer!p@p.users.hikari NOTICE #chatrules :hear ye")
+        ' Services talk in every window, errors (400 and up) in the active one.
+        FromServer(":ChanServ!services@services.hikari NOTICE Sakura :Channel registered.")
+        FromServer(":irc.hikari 482 Sakura #chatrules :You're not channel operator")
+        AssertShows(w.MainFlowLayoutPanel, "-Peer- hear ye")
+        AssertShows(w.MainFlowLayoutPanel, "-ChanServ- Channel registered.")
+        AssertShows(w.MainFlowLayoutPanel, "#chatrules You're not channel operator")
+        Assert.DoesNotContain(Lines(w.MainFlowLayoutPanel), Function(l) l.Contains("sold12") OrElse l.Contains("VERSION"))
+
+        ' Kicked: the window stays with the reason and an empty list.
+        FromServer(":Op!op@op.users.hikari KICK #chatrules Sakura :bye")
+        AssertShows(w.MainFlowLayoutPanel, "You have been kicked from #chatrules by Op (bye)")
+        Assert.Equal("0 Chatters", Ui.Run(Function() w.lblNicknameCount.Text))
+        Assert.Null(Ui.Run(Function() HikariClient.GetIRCChannel(RuleChan)))
+        CloseWindows()
+    End Sub
+
+    <Fact>
+    Public Sub TypedLinesFollowTheInputRules()
+        Session.SignIn("Sakura", "sakura123")
+        Using peer As New IrcPeer("Inputpeer")
+            peer.Send("JOIN " & Chan)
+            Dim w = JoinChannel(Chan)
+            ' Only a line that starts with "/" is a command; others are sent as typed (trimmed).
+            Say(w.txtChat, "  /me is not an action")
+            Received(peer, "PRIVMSG " & Chan & " :/me is not an action")
+            Say(w.txtChat, "/unknown is sent as chat")
+            Received(peer, "PRIVMSG " & Chan & " :/unknown is sent as chat")
+            ' Runs of ten spaces collapse to one: 25 spaces become 7.
+            Say(w.txtChat, "a" & New String(" "c, 25) & "b")
+            Received(peer, "PRIVMSG " & Chan & " :a" & New String(" "c, 7) & "b")
+            ' A line repeated is kept once in the history.
+            Say(w.txtChat, "same")
+            Say(w.txtChat, "same")
+            Ui.Run(Sub()
+                       PressKey(w.txtChat, Keys.Up)
+                       PressKey(w.txtChat, Keys.Up)
+                   End Sub)
+            Assert.StartsWith("a ", Ui.Run(Function() w.txtChat.Text))
+
+            ' Flood limit: five lines in the window, the sixth refused (and kept in the box) until the timer frees it.
+            Assert.True(Ui.WaitFor(Function() Not general_2.bolFloodTimerEnabled, 10), "flood window over")
+            For i As Integer = 1 To 6
+                Ui.Run(Sub()
+                           w.txtChat.Text = "line " & i
+                           PressKey(w.txtChat, Keys.Return)
+                       End Sub)
+            Next
+            Received(peer, " :line 5")
+            AssertShows(w.MainFlowLayoutPanel, "You're chatting too quickly! Please wait a few moments.")
+            Assert.Equal("line 6", Ui.Run(Function() w.txtChat.Text))
+            Assert.True(Ui.WaitFor(Function() Not general_2.bolFloodTimerEnabled, 10), "flood window over")
+            Ui.Run(Sub() PressKey(w.txtChat, Keys.Return))
+            Received(peer, " :line 6")
+        End Using
+        CloseWindows()
+    End Sub
+
+    <Fact>
+    Public Sub WordFilterMasksListedWordsWhenOn()
+        Session.SignIn("Sakura", "sakura123")
+        Dim lstSaved = Ui.Run(Function() general_2.BadWordLst)
+        Using peer As New IrcPeer("Filterpeer")
+            peer.Send("JOIN " & Chan)
+            Dim w = JoinChannel(Chan)
+            Ui.Run(Sub()
+                       general_2.BadWordLst = New List(Of String) From {"pudding", "a.c", " "}
+                       general_2.WordFilterEnabled = True
+                   End Sub)
+            peer.Send("PRIVMSG " & Chan & " :Pudding, PUDDING and puddings")
+            peer.Send("PRIVMSG " & Chan & " :abc but a.c")
+            peer.Send("PRIVMSG Sakura :private pudding")
+            AssertShows(w.MainFlowLayoutPanel, "<Filterpeer> *******, ******* and *******s")
+            AssertShows(w.MainFlowLayoutPanel, "<Filterpeer> abc but ***")
+            AssertShows(PrivateWindow("filterpeer").MainFlowLayoutPanel, "<Filterpeer> private *******")
+            Ui.Run(Sub() general_2.WordFilterEnabled = False)
+            peer.Send("PRIVMSG " & Chan & " :pudding unfiltered")
+            AssertShows(w.MainFlowLayoutPanel, "<Filterpeer> pudding unfiltered")
+        End Using
+        Ui.Run(Sub() general_2.BadWordLst = lstSaved)
+        CloseWindows()
+    End Sub
+
+    <Fact>
+    Public Sub IgnoreCodesAreReadAndWrittenPerFlag()
+        Session.SignIn("Sakura", "sakura123")
+        Dim strResult As String = Ui.Run(Function()
+                                             Dim colSaved = Hikari.My.Settings.IgnoreCodes
+                                             ignoremodule.dictionary_IgnoreList.Clear()
+                                             Dim colCodes As New Specialized.StringCollection
+                                             colCodes.AddRange({"Bob;03", "x;13", "z;9", "no-codes", "w;0123"})
+                                             Hikari.My.Settings.IgnoreCodes = colCodes
+                                             ignoremodule.Ignore_LoadData()
+                                             Dim strFlags = String.Join(" ", {"bob", "x", "z", "w"}.Select(Function(n) n & ":" & String.Concat({ignoremodule.IgnoreType.PublicType, ignoremodule.IgnoreType.PrivateType, ignoremodule.IgnoreType.Harmonization, ignoremodule.IgnoreType.Icon}.Select(Function(t) If(ignoremodule.IsUserIgnored(n, t), CInt(t).ToString, "")))))
+                                             ignoremodule.Ignore_SaveData()
+                                             Dim strSaved = String.Join(" ", Hikari.My.Settings.IgnoreCodes.Cast(Of String))
+                                             ignoremodule.dictionary_IgnoreList.Clear()
+                                             Hikari.My.Settings.IgnoreCodes = colSaved
+                                             ignoremodule.Ignore_LoadData()
+                                             Return strFlags & " | " & strSaved
+                                         End Function)
+        Assert.Equal("bob:14 x:24 z: w:1234 | bob;03 x;13 w;0123", strResult)
+    End Sub
+
+    <Fact>
+    Public Sub MentionsAreCapturedByNickOrWordOutsideIgnoredChannels()
+        Session.SignIn("Sakura", "sakura123")
+        Using peer As New IrcPeer("Capturepeer")
+            peer.Send("JOIN " & Chan)
+            peer.Send("JOIN #chatquiet")
+            Dim w = JoinChannel(Chan)
+            JoinChannel("#chatquiet")
+            Dim intLogged As Integer = Ui.Run(Function()
+                                                  general_2.EnableNickLogging = True
+                                                  general_2.lstNickMentionCaptures = New List(Of String) From {"moon"}
+                                                  general_2.lstNickMentionIgnoreChannels = New List(Of String) From {"#chatquiet"}
+                                                  Return general_2.lstNickMentionLog.Count
+                                              End Function)
+            For Each strLine In {Chan & " :SaKuRa?", Chan & " :sakuras", Chan & " :MOONLIGHT", Chan & " :nothing", "#chatquiet :sakura", "Sakura :sakura in private"}
+                peer.Send("PRIVMSG " & strLine)
+            Next
+            peer.Send("NOTICE " & Chan & " :notice to sakura")
+            AssertShows(w.MainFlowLayoutPanel, "-Capturepeer- notice to sakura")
+            Ui.Run(Sub() general_2.EnableNickLogging = False)
+            peer.Send("PRIVMSG " & Chan & " :sakura while off")
+            AssertShows(w.MainFlowLayoutPanel, "<Capturepeer> sakura while off")
+            Dim lstNew = Ui.Run(Function() general_2.lstNickMentionLog.Skip(intLogged).Select(Function(e) e.Substring(e.IndexOf(";"c) + 1)).ToArray())
+            Assert.Equal({"#chattests;Capturepeer;SaKuRa?", "#chattests;Capturepeer;sakuras", "#chattests;Capturepeer;MOONLIGHT", "#chattests;Capturepeer;notice to sakura"}, lstNew)
+            Ui.Run(Sub()
+                       general_2.lstNickMentionCaptures.Clear()
+                       general_2.lstNickMentionIgnoreChannels.Clear()
+                   End Sub)
+        End Using
         CloseWindows()
     End Sub
 End Class

@@ -173,9 +173,12 @@ Public Class ControlPanelTests
         Return Ui.Run(Function() formhandling.ChanServForm)
     End Function
 
-    ''' <summary>Clicks a panel button once its five-second pause is over, without waiting for the prompts it opens.</summary>
+    ''' <summary>
+    ''' Clicks a panel button once the last prompt has closed and the five-second pause is over,
+    ''' without waiting for the prompts it opens.
+    ''' </summary>
     Private Shared Sub Click(btn As Button)
-        Assert.True(Ui.WaitFor(Function() btn.Enabled, 10), btn.Name & " enabled")
+        Assert.True(Ui.WaitFor(Function() btn.Enabled AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal), 10), btn.Name & " enabled")
         Post(Sub() btn.PerformClick())
     End Sub
 
@@ -191,9 +194,7 @@ Public Class ControlPanelTests
     End Sub
 
     Private Shared Function ConsoleShows(panel As adminconsolefrm, strText As String) As Boolean
-        Dim b = Ui.WaitFor(Function() panel.txtConsole.Text.Contains(strText))
-        If Not b Then IO.File.AppendAllText("/tmp/fl-debug.txt", "WANT " & strText & vbLf & Ui.Run(Function() panel.txtConsole.Text) & vbLf)
-        Return b
+        Return Ui.WaitFor(Function() panel.txtConsole.Text.Contains(strText))
     End Function
 #End Region
 End Class

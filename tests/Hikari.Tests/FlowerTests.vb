@@ -12,9 +12,11 @@ Public Class FlowerTests
             Dim frm As chatfrm = JoinChannel(FlowerChannel)
             Dim intRedBefore As Integer = Ui.Run(Function() CInt(consoleForm.lblRed.Text))
 
+            ' The throw form opens from the Channel Control Panel.
+            Ui.Run(Sub() Mdi.ChannelControlPanelToolStripMenuItem.PerformClick())
             Dim frmFlower As adminsendflowerfrm = Ui.Run(Function()
-                                                              Dim f As New adminsendflowerfrm()
-                                                              f.Show()
+                                                              formhandling.ChanServForm.btnThrowFlower.PerformClick()
+                                                              Dim f As adminsendflowerfrm = Application.OpenForms.OfType(Of adminsendflowerfrm)().Last()
                                                               f.ListBox1.SelectedIndex = 5
                                                               f.btnSendPoint.PerformClick()
                                                               Return f
@@ -30,6 +32,7 @@ Public Class FlowerTests
             Assert.Equal(intRedBefore + 1, Ui.Run(Function() CInt(consoleForm.lblRed.Text)))
             Ui.Run(Sub()
                        frmFlower.Close()
+                       formhandling.ChanServForm.Close()
                        frm.Close()
                    End Sub)
         End Using
@@ -234,6 +237,7 @@ Public Class FlowerTests
             Assert.StartsWith("Special login", TakeInput(strOperPassword))
         Finally
             Process.Start("xdotool", "keyup Control_L").WaitForExit()
+            Ui.WaitFor(Function() Control.ModifierKeys = Keys.None, 5)
         End Try
         Assert.True(Ui.WaitFor(Function() HikariClient.HikariConnected AndAlso bolReadyforJoiningChannels AndAlso UserIsNetworkAdmin, 40), "signed in as oper " & strNick)
     End Sub
@@ -241,16 +245,19 @@ Public Class FlowerTests
     ''' <summary>Waits for the program's input box, types the answer, clicks OK; returns the box's message.</summary>
     Friend Shared Function TakeInput(strAnswer As String) As String
         Dim strMessage As String = Nothing
+        Dim frmBox As inputboxfrm = Nothing
         Assert.True(Ui.WaitFor(Function()
                                    ' A box just answered may still be showing while it closes.
-                                   Dim f As inputboxfrm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault(Function(x) x.Visible AndAlso x.Tag Is Nothing)
-                                   If f Is Nothing Then Return False
-                                   f.Tag = "answered"
-                                   strMessage = f.lblMessage.Text
-                                   f.txtInput.Text = strAnswer
-                                   f.btnOK.PerformClick()
+                                   frmBox = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault(Function(x) x.Visible AndAlso x.Tag Is Nothing)
+                                   If frmBox Is Nothing Then Return False
+                                   frmBox.Tag = "answered"
+                                   strMessage = frmBox.lblMessage.Text
+                                   frmBox.txtInput.Text = strAnswer
+                                   frmBox.btnOK.PerformClick()
                                    Return True
                                End Function), "input box " & strAnswer)
+        ' Its modal loop must end before the next click, or that click would run inside it.
+        Assert.True(Ui.WaitFor(Function() Not frmBox.Modal), "input box closed")
         Return strMessage
     End Function
 

@@ -35,8 +35,9 @@ Public Class ProfileTests
             End Using
             ' Reports of the description and of the image
             Ui.Run(Sub() ClickLink(viewer.LinkReportProfile))
+            Assert.True(Ui.WaitFor(Function() viewer.LinkReportProfile.Text = "Report submitted"))
             Ui.Run(Sub() ClickLink(viewer.LinkReportImage))
-            Assert.True(Ui.WaitFor(Function() viewer.LinkReportProfile.Text = "Report submitted" AndAlso viewer.LinkReportImage.Text = "Report submitted"))
+            Assert.True(Ui.WaitFor(Function() viewer.LinkReportImage.Text = "Report submitted"))
             ' Recent profiles: remembered in the box and in the settings
             Assert.Equal("tomoyo", Ui.Run(Function() CStr(viewer.ComboBox_ViewProfile.Items(0))))
             Assert.Contains("tomoyo", Ui.Run(Function() Hikari.My.Settings.RecentProfileList.Cast(Of String).ToList()))
@@ -77,6 +78,7 @@ Public Class ProfileTests
                    End Sub)
             Assert.True(Ui.WaitFor(Function() manager.lv_Thumbnails.Items.Count = intBefore AndAlso manager.TabControl1.Enabled))
             ' Icon: upload (pending), then delete
+            Ui.Run(Sub() manager.TabControl1.SelectedTab = manager.TabPage3)
             Assert.Equal("Upload was successful!", UploadThroughManager(manager.LinkChangeIcon, MakeImage("icon.png", 48, 48, ImageFormat.Png, True), True))
             Assert.True(Ui.WaitFor(Function() manager.pb_Icon.Image IsNot Nothing AndAlso manager.lblIconApprovalStatus.Visible))
             Assert.Equal("Your icon is pending approval.", Ui.Run(Function() manager.lblIconApprovalStatus.Text))
@@ -84,6 +86,7 @@ Public Class ProfileTests
             Assert.True(Ui.WaitFor(Function() manager.pb_Icon.Image Is Nothing AndAlso Not manager.lblIconApprovalStatus.Visible))
             ' Description
             Ui.Run(Sub()
+                       manager.TabControl1.SelectedTab = manager.TabPage4
                        manager.txtProfileDescription.Text = "I film everything my best friend does. Updated."
                        ClickLink(manager.LinkUpdateDescription)
                    End Sub)
@@ -106,12 +109,12 @@ Public Class ProfileTests
         ' Donation Key... opens the key window and closes About
         Ui.Run(Sub() ClickLink(Application.OpenForms.OfType(Of aboutfrm).First().lblDonateKey))
         Assert.True(Ui.WaitFor(Function() Not Application.OpenForms.OfType(Of aboutfrm).Any() AndAlso Application.OpenForms.OfType(Of frmdonationkey).Any()))
+        Dim frmKey As frmdonationkey = Ui.Run(Function() Application.OpenForms.OfType(Of frmdonationkey).First())
         Ui.Run(Sub()
-                   Dim frmKey As frmdonationkey = Application.OpenForms.OfType(Of frmdonationkey).First()
                    frmKey.txtName.Text = "Tomoyo"
                    frmKey.txtDonationKey.Text = "0123456789ABCDEF0123456789ABCDEF"
-                   frmKey.BeginInvoke(Sub() frmKey.btnOK.PerformClick())
                End Sub)
+        Later(Sub() frmKey.btnOK.PerformClick())
         Assert.Equal("Invalid donation key / name combination", Ui.TakeMessage())
         Assert.True(Ui.WaitFor(Function() Not Application.OpenForms.OfType(Of frmdonationkey).Any()))
         Assert.True(Ui.Run(Function() String.IsNullOrEmpty(general.ActualDonorName) AndAlso String.IsNullOrEmpty(Hikari.My.Settings.DonorKey)))
@@ -151,10 +154,13 @@ Public Class ProfileTests
         Dim manager As profilemanagerfrm = Nothing
         Try
             Assert.True(Ui.Run(Function() viewer.lvProfileListView.Items.Count) >= 3)
-            Dim szFirst As Size = ShowFullSize(viewer, 0)      ' ok-<bytes>
-            Dim szSecond As Size = ShowFullSize(viewer, 1)
+            Dim szFirst As Size = ShowFullSize(viewer, 0)
+            Dim szSecond As Size = ShowFullSize(viewer, 1)     ' ok-<bytes>, kept in the cache
             Assert.NotEqual(szFirst, szSecond)
-            Assert.Equal(szFirst, ShowFullSize(viewer, 0))     ' ok-same: the cached copy
+            Assert.Equal(szFirst, ShowFullSize(viewer, 0))     ' ok-same: shown from the cache
+            Assert.Equal(szSecond, ShowFullSize(viewer, 1))
+            Dim lstCached As List(Of String) = Ui.Run(Function() dictionary_ProfileImagesFullSize("tomoyo").Select(Function(c) c.strFileImageNumber).ToList())
+            Assert.Equal(lstCached.Distinct().Count(), lstCached.Count)
             ' The last image is deleted in the manager after the viewer listed it
             manager = OpenManager(viewer)
             Dim intCount As Integer = Ui.Run(Function() manager.lv_Thumbnails.Items.Count)
@@ -163,7 +169,10 @@ Public Class ProfileTests
                        ClickLink(manager.LinkDeleteSelectedImage)
                    End Sub)
             Assert.True(Ui.WaitFor(Function() manager.lv_Thumbnails.Items.Count = intCount - 1))
-            Ui.Run(Sub() viewer.lvProfileListView.Items(viewer.lvProfileListView.Items.Count - 1).Selected = True)
+            Ui.Run(Sub()
+                       viewer.lvProfileListView.SelectedItems.Clear()
+                       viewer.lvProfileListView.Items(viewer.lvProfileListView.Items.Count - 1).Selected = True
+                   End Sub)
             Assert.Equal("The requested image no longer exists; it's been deleted.", Ui.TakeMessage())
             Assert.True(Ui.WaitFor(Function() viewer.pb_Main.Image Is Nothing AndAlso Not viewer.LinkReportImage.Visible))
         Finally
@@ -175,12 +184,57 @@ Public Class ProfileTests
     End Sub
 
     <Fact>
+    Public Sub SubmissionMessagesNameWhatWasAcceptedAndWhen()
+        TomoyoHasApprovedImages()
+        Session.SignIn("Tomoyo", "tomoyo123")
+        Dim viewer As profileviewerfrm = OpenViewer("Tomoyo")
+        Dim manager As profilemanagerfrm = OpenManager(viewer)
+        Try
+            Dim lstRows As List(Of String) = Ui.Run(Function() manager.lvSubmissonMessages.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & "|" & i.SubItems(1).Text).ToList())
+            Dim strDate As String = lstRows.Last().Split("|"c)(1)
+            Assert.Equal("Profile image was accepted|" & strDate, lstRows.Last())   ' the oldest last
+            Assert.Contains("Card was accepted (Video-Camera)|" & strDate, lstRows)  ' a name with a dash
+        Finally
+            Ui.Run(Sub()
+                       manager.Close()
+                       viewer.Close()
+                   End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RecentProfilesKeepTheLastFiveAndAnUnknownNickIsMarked()
+        Session.SignIn("Meiling", "meiling123")
+        Dim viewer As profileviewerfrm = OpenViewer("Kero")
+        Try
+            For Each strNick As String In {"Sakura", "NetAdmin", "Suppi", "Tomoyo", "Nobody42"}
+                View(viewer, strNick)
+            Next
+            Assert.Equal("<Profile does not exist>", Ui.Run(Function() viewer.ComboBox_ViewProfile.Text))
+            Assert.Equal(Color.Red, Ui.Run(Function() viewer.ComboBox_ViewProfile.BackColor))
+            Assert.Equal({"nobody42", "tomoyo", "suppi", "netadmin", "sakura"}, Ui.Run(Function() viewer.ComboBox_ViewProfile.Items.Cast(Of String).ToArray()))
+            ' A key press gives back the typed nick; a nick further down moves to the top
+            Ui.Run(Sub() viewer.ComboBox_ViewProfile.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(viewer.ComboBox_ViewProfile, {New KeyEventArgs(Keys.End)}))
+            Assert.Equal("Nobody42", Ui.Run(Function() viewer.ComboBox_ViewProfile.Text), ignoreCase:=True)
+            View(viewer, "Suppi")
+            Assert.Equal({"suppi", "nobody42", "tomoyo", "netadmin", "sakura"}, Ui.Run(Function() viewer.ComboBox_ViewProfile.Items.Cast(Of String).ToArray()))
+            ' A new Profile Area starts with the saved list
+            Ui.Run(Sub() ClickLink(consoleForm.lblProfileArea))
+            Dim second As profileviewerfrm = Ui.Run(Function() Application.OpenForms.OfType(Of profileviewerfrm).Last())
+            Assert.Equal({"suppi", "nobody42", "tomoyo", "netadmin", "sakura"}, Ui.Run(Function() second.ComboBox_ViewProfile.Items.Cast(Of String).ToArray()))
+            Ui.Run(Sub() second.Close())
+        Finally
+            Ui.Run(Sub() viewer.Close())
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProfileEditsNeedPrivileges()
         Session.SignIn("Suppi", "suppi123")
         Dim viewer As profileviewerfrm = OpenViewer("Suppi")
         Dim manager As profilemanagerfrm = OpenManager(viewer)
         Try
-            For Each link As LinkLabel In {manager.LinkUploadNewImage, manager.LinkChangeIcon}
+            For Each link As LinkLabel In {manager.LinkUploadNewImage, manager.LinkChangeIcon, manager.LinkDeleteSelectedImage}
                 Later(Sub() ClickLink(link))
                 Assert.Equal("Cannot edit your profile, yet.", TakePrivilegeMessage())
             Next
@@ -188,6 +242,10 @@ Public Class ProfileTests
             Later(Sub() ClickLink(manager.LinkUpdateDescription))
             Assert.Equal("Cannot edit your profile, yet.", TakePrivilegeMessage())
             Assert.False(Ui.Run(Function() Application.OpenForms.OfType(Of uploadimagefrm).Any() OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType().Name = "DialogForm")))
+            ' Submitting a card is refused in the same way
+            Later(Sub() ClickLink(consoleForm.lblSubmitACard))
+            Assert.Equal("Cannot upload cards, yet.", TakePrivilegeMessage())
+            Assert.False(Ui.Run(Function() Application.OpenForms.OfType(Of uploadstationfrm).Any()))
         Finally
             Ui.Run(Sub()
                        manager.Close()
@@ -200,7 +258,7 @@ Public Class ProfileTests
 
 #Region "Helpers"
 
-    ''' <summary>Once per run: Tomoyo uploads three profile images through the manager and they pass review (10 s).</summary>
+    ''' <summary>Once per run: Tomoyo uploads three profile images through the manager and a card; they pass review (10 s).</summary>
     Private Shared Sub TomoyoHasApprovedImages()
         If bolTomoyoHasImages Then Return
         Session.SignIn("Tomoyo", "tomoyo123")
@@ -212,6 +270,12 @@ Public Class ProfileTests
             Assert.Equal("Upload was successful!", UploadThroughManager(manager.LinkUploadNewImage, MakeImage("b.jpg", 320, 240, ImageFormat.Jpeg, True), True))
             Assert.Equal("Upload was successful!", UploadThroughManager(manager.LinkUploadNewImage, MakeImage("c.png", 180, 180, ImageFormat.Png, True), True))
             Assert.True(Ui.WaitFor(Function() manager.lv_Thumbnails.Items.Count = intBefore + 3))
+            ' A card submitted as the upload station posts it (for the submission messages)
+            Dim content As New Net.Http.MultipartFormDataContent()
+            content.Add(New Net.Http.StreamContent(New MemoryStream(File.ReadAllBytes(MakeImage("card.jpg", 200, 280, ImageFormat.Jpeg, True)))), "Card", "File")
+            content.Headers.Add("CardInfo", "NA;Video-Camera;Tomoyo Films;NA;NA;Tomoyo;;NA")
+            Dim reply As Net.Http.HttpResponseMessage = Ui.Run(Function() general.ASPClient.PostAsync("https://cardhub.example/app4/user.ashx?action=card-add", content)).Result
+            Assert.Equal("ok", reply.Headers.GetValues("UploadReply").First())
         Finally
             Ui.Run(Sub()
                        manager.Close()
@@ -226,13 +290,18 @@ Public Class ProfileTests
     Private Shared Function OpenViewer(strNick As String) As profileviewerfrm
         Ui.Run(Sub() ClickLink(consoleForm.lblProfileArea))
         Dim viewer As profileviewerfrm = Ui.Run(Function() Application.OpenForms.OfType(Of profileviewerfrm).Last())
+        View(viewer, strNick)
+        Return viewer
+    End Function
+
+    ''' <summary>Types the nick in the viewer's box and clicks View; waits until the profile (or its absence) is shown.</summary>
+    Private Shared Sub View(viewer As profileviewerfrm, strNick As String)
         Ui.Run(Sub()
                    viewer.ComboBox_ViewProfile.Text = strNick
                    viewer.btnViewProfile.PerformClick()
                End Sub)
-        Assert.True(Ui.WaitFor(Function() viewer.btnViewProfile.Enabled AndAlso viewer.Text = strNick))
-        Return viewer
-    End Function
+        Assert.True(Ui.WaitFor(Function() viewer.btnViewProfile.Enabled AndAlso String.Compare(viewer.Text, strNick, True) = 0))
+    End Sub
 
     ''' <summary>"Edit My Profile" in the viewer; waits until the manager has loaded.</summary>
     Private Shared Function OpenManager(viewer As profileviewerfrm) As profilemanagerfrm
@@ -269,7 +338,10 @@ Public Class ProfileTests
     ''' <summary>Selects a thumbnail of the viewer and returns the size of the full-size image it shows.</summary>
     Private Shared Function ShowFullSize(viewer As profileviewerfrm, intIndex As Integer) As Size
         Dim strNumber As String = Ui.Run(Function() viewer.lvProfileListView.Items(intIndex).Name)
-        Ui.Run(Sub() viewer.lvProfileListView.Items(intIndex).Selected = True)
+        Ui.Run(Sub()
+                   viewer.lvProfileListView.SelectedItems.Clear()
+                   viewer.lvProfileListView.Items(intIndex).Selected = True
+               End Sub)
         Assert.True(Ui.WaitFor(Function() viewer.pb_Main.Image IsNot Nothing AndAlso viewer.LinkReportImage.Visible = False AndAlso
                                    CStr(viewer.GetType().GetField("strImageIndex_CurrentlyViewing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(viewer)) = strNumber))
         Return Ui.Run(Function() viewer.pb_Main.Image.Size)

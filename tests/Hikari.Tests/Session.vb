@@ -7,21 +7,27 @@ Public Module Session
     ''' <summary>Types the nickname and password on the console and clicks Sign in; waits for the channel list.</summary>
     Public Sub SignIn(strNick As String, strPassword As String)
         If Ui.Run(Function() HikariClient.HikariConnected AndAlso String.Equals(HikariClient.Nickname, strNick, StringComparison.OrdinalIgnoreCase)) Then Return
+        Ui.CloseDialogs()
         SignOut()
         Ui.Run(Sub()
                    consoleForm.txtNickName.Text = strNick
                    consoleForm.txtPassword.Text = strPassword
                    consoleForm.btnConnect.PerformClick()
                End Sub)
-        Assert.True(Ui.WaitFor(Function() HikariClient.HikariConnected AndAlso bolReadyforJoiningChannels AndAlso consoleForm.lvChannels.Items.Count > 0, 40), "signed in as " & strNick)
+        Assert.True(Ui.WaitFor(Function() HikariClient.HikariConnected AndAlso bolReadyforJoiningChannels AndAlso dictionaryChannels.Count > 0, 40), "signed in as " & strNick)
     End Sub
 
     ''' <summary>Quits the IRC session the way closing the program does; the client falls back to the sign-in panel.</summary>
     Public Sub SignOut()
         If Not Ui.Run(Function() HikariClient.HikariConnected) Then Return
         Ui.Run(Sub() HikariClient.SendRawText("QUIT"))
-        Assert.True(Ui.WaitFor(Function() Not HikariClient.HikariConnected AndAlso consoleForm.btnConnect.Enabled))
-        Ui.Run(Sub() Reconnect_timer = -1)
+        Assert.True(Ui.WaitFor(Function() Not HikariClient.HikariConnected))
+        ' The sign-in panel is locked for ten ticks after a disconnect (ForceWaitSignin); end the wait early.
+        Ui.Run(Sub()
+                   Reconnect_timer = -1
+                   consoleForm.LoginCounter = 0
+               End Sub)
+        Assert.True(Ui.WaitFor(Function() consoleForm.btnConnect.Enabled))
     End Sub
 End Module
 

@@ -41,6 +41,20 @@ Public Module Ui
         Loop While Now < dateUntil
         Return False
     End Function
+    ''' <summary>Cancels the modal dialogs and message boxes a test before may have left open.</summary>
+    Public Sub CloseDialogs()
+        For intTry As Integer = 1 To 5
+            If Not Run(Function()
+                           Dim lstModal = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList()
+                           For Each f As Form In lstModal
+                               f.DialogResult = DialogResult.Cancel
+                           Next
+                           Return lstModal.Count > 0
+                       End Function) Then Return
+            Thread.Sleep(300)
+        Next
+    End Sub
+
     ''' <summary>
     ''' Waits for a message box, answers it with the given result and returns its text
     ''' (Nothing when none came up in time).
