@@ -156,6 +156,8 @@ Public Class mdifrm
             If Not IsNothing(My.Settings.lstWordFilter) AndAlso My.Settings.lstWordFilter.Count > 0 Then
                 BadWordLst = My.Settings.lstWordFilter.Cast(Of String).ToList()
             Else
+                'Start from the built-in words only (this runs at every sign-in)
+                BadWordLst.Clear()
                 BadWordLst.Add("fuck")
                 BadWordLst.Add("shit")
                 BadWordLst.Add("asshole")

@@ -19,8 +19,16 @@ for _ in $(seq 120); do grep -q '^ready' "$state/server.log" && break; sleep 0.5
 grep -q '^ready' "$state/server.log" || { cat "$state/server.log"; echo "0 passed, 1 failed"; exit 1; }
 
 cd "$root/tests/Hikari.Tests/bin/Debug/net48" || exit 1
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Hikari.Tests.dll -noshadow -parallel none | tee "$state/tests.log"
-status=${PIPESTATUS[0]}
+# Mono's Windows Forms can hang at exit once the runner is done: the summary is read from the log,
+# and a runner still there 30 s after it is stopped.
+timeout 3600 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Hikari.Tests.dll -noshadow -parallel none > "$state/tests.log" 2>&1 &
+tests=$!
+tail -f "$state/tests.log" --pid=$tests &
+while kill -0 $tests 2>/dev/null && ! grep -q 'TEST EXECUTION SUMMARY' "$state/tests.log"; do sleep 2; done
+for _ in $(seq 15); do kill -0 $tests 2>/dev/null || break; sleep 2; done
+kill -- -$tests 2>/dev/null; pkill -f "$runner" 2>/dev/null
+wait $tests; status=$?
+grep -q 'TEST EXECUTION SUMMARY' "$state/tests.log" && status=0
 total=$(grep -o 'Total: [0-9]*' "$state/tests.log" | tail -1 | grep -o '[0-9]*')
 failed=$(grep -o 'Failed: [0-9]*' "$state/tests.log" | tail -1 | grep -o '[0-9]*')
 errors=$(grep -o 'Errors: [0-9]*' "$state/tests.log" | tail -1 | grep -o '[0-9]*')

@@ -9,6 +9,7 @@ Imports Hikari
 ''' </summary>
 Public Class AccountTests
 
+    ''' <summary>J2: signed in, the console shows the channel list and the account's points.</summary>
     <Fact>
     Public Sub SignInShowsTheChannelList()
         Session.SignIn("Sakura", "sakura123")
@@ -42,7 +43,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J2: three wrong passwords, then the captcha; answered, the sign-in is retried by itself (password box blanked).</summary>
+    ''' <summary>J2: three wrong passwords, then the captcha; answered, the sign-in is retried by itself although the password box was blanked (Remember password off).</summary>
     <Fact>
     Public Sub CaptchaAfterWrongPasswordsThenTheRetrySignsIn()
         ReadyToSignIn()

@@ -189,18 +189,20 @@ Public Class ChatTests
         bmpIcon.Save(msIcon, Drawing.Imaging.ImageFormat.Png)
         Dim content As New Net.Http.MultipartFormDataContent()
         content.Add(New Net.Http.ByteArrayContent(msIcon.ToArray()), "ProfileImage", "File")
-        Dim reply = Ui.Run(Function() general.ASPClient.PostAsync("https://chat.example/app4/user.ashx?action=icon-submit", content)).Result
+        Dim client = Ui.Run(Function() general.ASPClient)
+        Dim reply = client.PostAsync("https://chat.example/app4/user.ashx?action=icon-submit", content).Result
         Assert.StartsWith("ok", reply.Headers.GetValues("UploadReply").First())
-        Assert.True(Ui.WaitFor(Function()
-                                   Dim req As New Net.Http.HttpRequestMessage(Net.Http.HttpMethod.Get, "https://chat.example/app4/user.ashx?action=icons-get")
-                                   req.Headers.Add("RequestedNicks", "Chatpal")
-                                   Dim strReply = Text.Encoding.ASCII.GetString(general.ASPClient.SendAsync(req).Result.Content.ReadAsByteArrayAsync().Result)
-                                   Return Not strReply.StartsWith("ok-multi-1-Chatpal:v:0;")
-                               End Function, 30), "Chatpal's icon accepted")
-        bolPalIcon = True
+        For i As Integer = 1 To 60
+            Dim req As New Net.Http.HttpRequestMessage(Net.Http.HttpMethod.Get, "https://chat.example/app4/user.ashx?action=icons-get")
+            req.Headers.Add("RequestedNicks", "Chatpal")
+            bolPalIcon = Not Text.Encoding.ASCII.GetString(client.SendAsync(req).Result.Content.ReadAsByteArrayAsync().Result).StartsWith("ok-multi-1-Chatpal:v:0;")
+            If bolPalIcon Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.True(bolPalIcon, "Chatpal's icon accepted")
     End Sub
 
-    ''' <summary>True when the last chat line from the nick shows the icon uploaded for Chatpal (red in the middle; the image list keeps 8-bit colour).</summary>
+    ''' <summary>True when the last chat line shows the icon uploaded for Chatpal (red in the middle; the image list keeps 8-bit colour).</summary>
     Private Shared Function LastLineHasPalIcon(pnlChat As Panel) As Boolean
         Return Ui.Run(Function()
                           Dim pnl = pnlChat.Controls.OfType(Of Panel).Last()
@@ -296,6 +298,7 @@ Public Class ChatTests
         End Using
         CloseWindows()
     End Sub
+
     ' ---- J10 operator actions ------------------------------------------------------------------
 
     <Fact>
@@ -618,7 +621,7 @@ Public Class ChatTests
             AssertShows(w.MainFlowLayoutPanel, "<Blockwatch> still here")
             Assert.DoesNotContain(Lines(w.MainFlowLayoutPanel), Function(l) l.Contains("you cannot read me"))
             Assert.Null(Ui.Run(Function() HikariClient.GetPrivateChatSession("chatpal")))
-            Assert.False(Ui.Run(Function() cardsmdl.IconsCache.Images.ContainsKey("chatpal")))
+            Assert.False(Ui.WaitFor(Function() cardsmdl.IconsCache.Images.ContainsKey("chatpal"), 3), "icon fetched again after the rejoin")
             SelectNick(w, "Chatpal")
             Ui.Run(Sub()
                        timervariables.HarmonizeAgain_timer = -1
@@ -835,8 +838,15 @@ Public Class ChatTests
 
     <Fact>
     Public Sub WordFilterMasksListedWordsWhenOn()
+        ' A list never edited gets the built-in words once, however often one signs in.
+        Session.SignIn("Sakura", "sakura123")
+        Dim colSaved = Ui.Run(Function() Hikari.My.Settings.lstWordFilter)
+        Ui.Run(Sub() Hikari.My.Settings.lstWordFilter = Nothing)
+        Session.SignOut()
         Session.SignIn("Sakura", "sakura123")
         Dim lstSaved = Ui.Run(Function() general_2.BadWordLst)
+        Assert.Equal(lstSaved.Distinct().Count(), lstSaved.Count)
+        Ui.Run(Sub() Hikari.My.Settings.lstWordFilter = colSaved)
         Using peer As New IrcPeer("Filterpeer")
             peer.Send("JOIN " & Chan)
             Dim w = JoinChannel(Chan)
