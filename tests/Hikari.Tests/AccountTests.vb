@@ -5,7 +5,7 @@ Imports Hikari
 ''' <summary>
 ''' Start and account jobs J2–J8 (sign in, sign out and reconnect, new account, password reset, channel
 ''' list, Talk to Hikari, the console ad), then the rules they rest on. Seed accounts of these tests:
-''' Aoi, Midori (captcha), Shiro (reset), Kuro (not approved), Haiiro (suspended), Akane (admin).
+''' Sora, Midori (captcha), Shiro (reset), Kuro (not approved), Haiiro (suspended), Akane (admin).
 ''' </summary>
 Public Class AccountTests
 
@@ -24,20 +24,20 @@ Public Class AccountTests
     Public Sub RememberPasswordKeepsItEncryptedInTheSettings()
         ReadyToSignIn()
         Ui.Run(Sub() consoleForm.chkRememberPassword.Checked = True)
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Dim strSaved As String = Ui.Run(Function() Hikari.My.MySettings.Default.NicknamePassword)
-        Assert.Equal("Aoi", Ui.Run(Function() Hikari.My.MySettings.Default.Nickname))
-        Assert.NotEqual("aoi123", strSaved)
-        Assert.Equal("aoi123", Ui.Run(Function()
+        Assert.Equal("Sora", Ui.Run(Function() Hikari.My.MySettings.Default.Nickname))
+        Assert.NotEqual("sora123", strSaved)
+        Assert.Equal("sora123", Ui.Run(Function()
                                           Dim strPlain As String = ""
                                           general_2.DecryptText(strSaved, strPlain, general_2.HikariEncryptionKey.OnlinePasswordKey)
                                           Return strPlain
                                       End Function))
-        Assert.Equal("aoi123", Ui.Run(Function() consoleForm.txtPassword.Text))
+        Assert.Equal("sora123", Ui.Run(Function() consoleForm.txtPassword.Text))
 
         Session.SignOut()
         Ui.Run(Sub() consoleForm.chkRememberPassword.Checked = False)
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Assert.Equal("", Ui.Run(Function() Hikari.My.MySettings.Default.NicknamePassword))
         Assert.Equal("", Ui.Run(Function() consoleForm.txtPassword.Text))
         Session.SignOut()
@@ -96,7 +96,7 @@ Public Class AccountTests
     ''' <summary>J3: a lost connection shows the sign-in panel; the reconnect timer signs back in and rejoins the channel.</summary>
     <Fact>
     Public Sub LostConnectionShowsTheSignInPanelAndTheTimerReconnects()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Ui.Run(Sub() HikariClient.cmdJoinChannel("#acctests"))
         Assert.True(Ui.WaitFor(Function() FindChatWindow("#acctests") IsNot Nothing))
 
@@ -108,7 +108,7 @@ Public Class AccountTests
         Ui.Run(Sub() Reconnect_timer = 178) ' the timer fires at 180 (seconds)
         Assert.True(Ui.WaitFor(Function() HikariClient.HikariConnected AndAlso Not consoleForm.LoginDetailsPanel.Visible), "reconnected")
         Assert.True(Ui.WaitFor(Function() FindChatWindow("#acctests") IsNot Nothing AndAlso
-                                   DirectCast(FindChatWindow("#acctests"), chatfrm).ListView1.Items.ContainsKey("aoi")), "channel rejoined")
+                                   DirectCast(FindChatWindow("#acctests"), chatfrm).ListView1.Items.ContainsKey("sora")), "channel rejoined")
         Ui.Run(Sub() FindChatWindow("#acctests").Close())
         Session.SignOut()
     End Sub
@@ -177,7 +177,7 @@ Public Class AccountTests
     ''' <summary>J6: a channel's details; Chat Here joins; double-click brings the open window forward; #roleplay refused; recent on top.</summary>
     <Fact>
     Public Sub ChannelListShowsDetailsJoinsAndPutsRecentOnTop()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Ui.Run(Sub()
                    If FindChatWindow("#anime") IsNot Nothing Then FindChatWindow("#anime").Close()
                End Sub)
@@ -212,7 +212,7 @@ Public Class AccountTests
     <Fact>
     Public Sub TalkToHikariTypesTextOffersOptionsAndSavesTheChoice()
         ReadyToSignIn()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Assert.True(Ui.Run(Function() consoleForm.lblTalkToHikari.Visible))
         Ui.Run(Sub() ClickLink(consoleForm.lblTalkToHikari))
         ' The new stories come in random order: ask again until the one with a choice comes up.
@@ -247,7 +247,7 @@ Public Class AccountTests
     ''' <summary>J8: the console shows the stand-in's text ad with its link.</summary>
     <Fact>
     Public Sub ConsoleShowsTheTextAd()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Assert.True(Ui.WaitFor(Function() consoleForm.lblAdMessage1.Text = "Trade cards with your friends in #cards!"))
         Assert.True(Ui.Run(Function() consoleForm.lblAdMessage1.Visible AndAlso consoleForm.lblAdLink1.Visible AndAlso Not consoleForm.pb_AdBanner.Visible))
         Assert.Equal("Visit the chat site", Ui.Run(Function() consoleForm.lblAdLink1.Text))
@@ -300,20 +300,20 @@ Public Class AccountTests
                                                        Dim lst As New List(Of String)
                                                        For Each k As general_2.HikariEncryptionKey In [Enum].GetValues(GetType(general_2.HikariEncryptionKey))
                                                            Dim strEncrypted As String = "", strBack As String = "", strWrongKey As String = "unchanged"
-                                                           Dim bolOk As Boolean = general_2.EncryptText("aoi:pass;12", strEncrypted, k) AndAlso general_2.DecryptText(strEncrypted, strBack, k)
+                                                           Dim bolOk As Boolean = general_2.EncryptText("sora:pass;12", strEncrypted, k) AndAlso general_2.DecryptText(strEncrypted, strBack, k)
                                                            Dim bolWrong As Boolean = general_2.DecryptText(strEncrypted, strWrongKey, CType((k + 1) Mod 3, general_2.HikariEncryptionKey))
-                                                           lst.Add(bolOk & " " & (strEncrypted <> "aoi:pass;12") & " " & strBack & " " & bolWrong & " " & strWrongKey)
+                                                           lst.Add(bolOk & " " & (strEncrypted <> "sora:pass;12") & " " & strBack & " " & bolWrong & " " & strWrongKey)
                                                        Next
                                                        Return lst
                                                    End Function)
         Assert.Equal(3, lstResults.Count)
-        Assert.All(lstResults, Sub(s) Assert.Equal("True True aoi:pass;12 False unchanged", s))
+        Assert.All(lstResults, Sub(s) Assert.Equal("True True sora:pass;12 False unchanged", s))
     End Sub
 
     ''' <summary>get-channels: lines split into name, website, default flag, short and long description; a reply without its end marker is ignored.</summary>
     <Fact>
     Public Sub ChannelListReplyIsParsed()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         WithReply("ok-#zeta;na;x;Zeta short;Zeta long<new>second line" & vbCrLf & "#alpha;http://alpha.example;default;Alpha short;Alpha long" & vbCrLf & "-end",
                   Sub() consoleForm.DownloadChannelsList())
         Assert.True(Ui.WaitFor(Function() ChannelRows() = "#zeta:Zeta short,#alpha:Alpha short"), "rows")
@@ -339,7 +339,7 @@ Public Class AccountTests
     <Fact>
     Public Sub ScriptReplyIsParsed()
         ReadyToSignIn()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Dim strScript As String = Ui.Run(Function() "ok-" & Encrypted("[Greeting]") & vbCrLf & Encrypted("Hello from the test script") & vbCrLf & "-----" & vbCrLf &
                                                     Encrypted("[Angry]") & vbCrLf & Encrypted("Go away") & vbCrLf)
         WithReply(strScript & "-end" & vbCrLf, Sub() ClickLink(consoleForm.lblTalkToHikari))
@@ -365,7 +365,7 @@ Public Class AccountTests
     ''' <summary>ad-get: "text-description|link text|url" or "image-target;bytes"; a text ad without three parts changes nothing.</summary>
     <Fact>
     Public Sub AdReplyShowsTextOrBanner()
-        Session.SignIn("Aoi", "aoi123")
+        Session.SignIn("Sora", "sora123")
         Dim bytPng As Byte()
         Using bmp As New Drawing.Bitmap(40, 10), ms As New MemoryStream
             bmp.Save(ms, Drawing.Imaging.ImageFormat.Png)
