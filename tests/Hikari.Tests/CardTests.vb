@@ -559,8 +559,14 @@ Public Class CardTests
     End Function
 
     Private Shared Sub DeleteWithPassword(strPassword As String)
-        Ui.Run(Sub() CardViewerForm.BeginInvoke(Sub() CardViewerForm.DeleteSelectedCardsToolStripMenuItem.PerformClick()))
-        Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of inputboxfrm).Any))
+        ' A click while the viewer is still busy loading is ignored by the program: click again then.
+        Dim bolAsked As Boolean = False
+        For intTry As Integer = 1 To 5
+            Ui.Run(Sub() CardViewerForm.BeginInvoke(Sub() CardViewerForm.DeleteSelectedCardsToolStripMenuItem.PerformClick()))
+            bolAsked = Ui.WaitFor(Function() Application.OpenForms.OfType(Of inputboxfrm).Any, 6)
+            If bolAsked Then Exit For
+        Next
+        Assert.True(bolAsked)
         Ui.Run(Sub()
                    Dim box As inputboxfrm = Application.OpenForms.OfType(Of inputboxfrm).First
                    box.txtInput.Text = strPassword
