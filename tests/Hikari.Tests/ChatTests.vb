@@ -441,6 +441,7 @@ Public Class ChatTests
             Ui.Run(Sub() ClickLink(pw.LinkLabel1))
             Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of profileviewerfrm).Any(Function(f) f.txtProfileDescription.Text = "Chat tests: the private-chat partner.")), "profile of Chatpal")
             Ui.Run(Sub()
+                       timervariables.HarmonizeAgain_timer = -1 'an earlier test's harmonize may still be in its wait
                        pw.Activate()
                        ClickLink(pw.LinkLabel2)
                    End Sub)
