@@ -130,7 +130,7 @@ Public Module HikariClient
         CloseIRCConnection()
         HikariClientChannels.Clear()
         strWhereIsNickLCase = String.Empty
-        UserIsNetworkAdmin = False
+        SetNetworkAdmin(False)
         Try
             If bolWasSignedIn Then
                 mdifrm.DisconnectHikari()
@@ -693,6 +693,8 @@ Public Module HikariClient
 
     Private Sub SetNetworkAdmin(ByVal bolAdmin As Boolean)
         UserIsNetworkAdmin = bolAdmin
+        'The admin menu opens from the status strip for the network admin only
+        mdifrm.StatusStrip1.ContextMenuStrip = If(bolAdmin, mdifrm.mnuAdmin, Nothing)
         For Each ChatWindow As KeyValuePair(Of String, chatfrm) In lstChatfrms
             ShowOpMenusBasedOnOpStatus(ChatWindow.Key, ChatWindow.Value)
         Next

@@ -1012,6 +1012,7 @@ Module general
             If String.Compare(frm.strChatChannelLCase, strChannel, True) = 0 Then
                 frm.Hide()
                 frm.Show()
+                frm.BringToFront() 'Showing it again does not bring an MDI child to the front
                 Exit For
             End If
         Next

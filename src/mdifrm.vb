@@ -122,6 +122,7 @@ Public Class mdifrm
         Me.Size = My.Settings.ClientSize
         Dim pnt As Point = My.Settings.ClientLocation
         If pnt.X <> 0 And pnt.Y <> 0 Then
+            Me.StartPosition = FormStartPosition.Manual 'Or the designer's CenterScreen moves it when shown
             Me.Location = My.Settings.ClientLocation
         End If
 
@@ -683,6 +684,12 @@ Public Class mdifrm
 #Region "Channel Control Panel Menu Item"
     Private Sub ChannelControlPanelToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ChannelControlPanelToolStripMenuItem.Click
         ShowChannelControlPanel()
+    End Sub
+
+    Private Sub SendFlowerToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles SendFlowerToolStripMenuItem.Click
+        Dim fm As New adminsendflowerfrm()
+
+        fm.Show()
     End Sub
 
 #End Region

@@ -431,7 +431,7 @@ Public Class CardTests
         Try
             ChooseImage(up, MakeJpg(3000, 600))
             Assert.Equal("The image you selected is too small." & vbNewLine & "Try selecting an image with bigger dimensions.", Ui.TakeMessage())
-            Assert.Null(Ui.Run(Function() up.PictureBox1.BackgroundImage))
+            Assert.True(Ui.WaitFor(Function() up.lblImageFile.Text = "<No image specified>" AndAlso up.PictureBox1.BackgroundImage Is Nothing), "image refused")
 
             ChooseImage(up, MakeJpg(300, 300))
             Ui.Run(Sub()
@@ -450,7 +450,9 @@ Public Class CardTests
                 Assert.Equal(pair.Item2, Ui.TakeMessage())
             Next
         Finally
+            Ui.CloseDialogs()
             Ui.Run(Sub() up.Close())
+            Ui.WaitFor(Function() Not Application.OpenForms.OfType(Of uploadstationfrm).Any)
             DeleteImages("")
         End Try
     End Sub
@@ -510,14 +512,19 @@ Public Class CardTests
     ''' <summary>Browse..., then types the path into the file dialog and clicks Open.</summary>
     Private Shared Sub ChooseImage(up As uploadstationfrm, strPath As String)
         DeleteImages(strPath)
-        Ui.Run(Sub() up.BeginInvoke(Sub() up.btnBrowse.PerformClick()))
+        Dim bolRead As Boolean = False
+        Ui.Run(Sub() up.BeginInvoke(Sub()
+                                        up.btnBrowse.PerformClick()
+                                        bolRead = True
+                                    End Sub))
         Assert.True(Ui.WaitFor(Function() Application.OpenForms.Cast(Of Form).Any(Function(f) f.Text = "Choose image")))
         Ui.Run(Sub()
                    Dim dlg As Form = Application.OpenForms.Cast(Of Form).First(Function(f) f.Text = "Choose image")
                    dlg.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strPath
                    dlg.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
                End Sub)
-        Assert.True(Ui.WaitFor(Function() Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Text = "Choose image")))
+        ' The picture is read once the dialog has closed: wait for that, or for the message it brings.
+        Assert.True(Ui.WaitFor(Function() bolRead OrElse Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType().Name = "MessageBoxForm")), "image read")
     End Sub
 
     ''' <summary>Types a brand and leaves the box, which checks it with the server.</summary>

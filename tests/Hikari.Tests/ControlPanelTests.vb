@@ -152,24 +152,18 @@ Public Class ControlPanelTests
     End Sub
 
     <Fact>
-    Public Sub OnlyNetworkAdminsGetTheSysopCommands()
+    Public Sub OnlyTheNetworkAdminGetsTheAdminMenu()
+        FlowerTests.SignInAsOper("Hanako", "hanako123", "hanakooper")
+        Assert.True(Ui.Run(Function() FlowerTests.Mdi.StatusStrip1.ContextMenuStrip Is FlowerTests.Mdi.mnuAdmin))
+        ' Signing in again signs out first: the menu goes with the oper status.
         Session.SignIn("Tsubaki", "tsubaki123")
-        Post(Sub() FlowerTests.Mdi.ChannelControlPanelToolStripMenuItem.PerformClick())
-        Assert.Equal("Please click on the window of the channel you want to manage first.", Ui.TakeMessage())
-        Dim frm As chatfrm = FlowerTests.JoinChannel("#cpuser")
-        Dim panel As adminconsolefrm = OpenPanel()
-        Assert.Equal("Channel Control Panel #cpuser", Ui.Run(Function() panel.Text))
-        Assert.False(Ui.Run(Function() panel.GroupBox1.Visible OrElse panel.chkLockText.Visible))
-        Ui.Run(Sub()
-                   panel.Close()
-                   frm.Close()
-               End Sub)
+        Assert.Null(Ui.Run(Function() FlowerTests.Mdi.StatusStrip1.ContextMenuStrip))
     End Sub
 
 #Region "Helpers"
-    ''' <summary>Opens the panel from the main window's menu.</summary>
+    ''' <summary>Opens the panel from the admin menu of the main window's status strip.</summary>
     Private Shared Function OpenPanel() As adminconsolefrm
-        Ui.Run(Sub() FlowerTests.Mdi.ChannelControlPanelToolStripMenuItem.PerformClick())
+        FlowerTests.ClickAdminMenu("ChannelControlPanelToolStripMenuItem")
         Assert.True(Ui.WaitFor(Function() formhandling.ChanServConsoleWindowOpen AndAlso formhandling.ChanServForm.Visible))
         Return Ui.Run(Function() formhandling.ChanServForm)
     End Function

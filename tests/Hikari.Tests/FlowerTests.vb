@@ -12,10 +12,9 @@ Public Class FlowerTests
             Dim frm As chatfrm = JoinChannel(FlowerChannel)
             Dim intRedBefore As Integer = Ui.Run(Function() CInt(consoleForm.lblRed.Text))
 
-            ' The throw form opens from the Channel Control Panel.
-            Ui.Run(Sub() Mdi.ChannelControlPanelToolStripMenuItem.PerformClick())
+            ' The throw form opens from the admin menu's Send Flower.
+            ClickAdminMenu("SendFlowerToolStripMenuItem")
             Dim frmFlower As adminsendflowerfrm = Ui.Run(Function()
-                                                              formhandling.ChanServForm.btnThrowFlower.PerformClick()
                                                               Dim f As adminsendflowerfrm = Application.OpenForms.OfType(Of adminsendflowerfrm)().Last()
                                                               f.ListBox1.SelectedIndex = 5
                                                               f.btnSendPoint.PerformClick()
@@ -32,7 +31,6 @@ Public Class FlowerTests
             Assert.Equal(intRedBefore + 1, Ui.Run(Function() CInt(consoleForm.lblRed.Text)))
             Ui.Run(Sub()
                        frmFlower.Close()
-                       formhandling.ChanServForm.Close()
                        frm.Close()
                    End Sub)
         End Using
@@ -221,6 +219,17 @@ Public Class FlowerTests
             Return Hikari.My.MyProject.Forms.mdifrm
         End Get
     End Property
+
+    ''' <summary>As a right-click on the main window's status strip: shows the admin menu it holds and clicks an item of it.</summary>
+    Friend Shared Sub ClickAdminMenu(strItemName As String)
+        Ui.Run(Sub()
+                   Dim mnu As ContextMenuStrip = Mdi.StatusStrip1.ContextMenuStrip
+                   Assert.NotNull(mnu)
+                   mnu.Show(Mdi.StatusStrip1, New Drawing.Point(20, 5))
+                   mnu.Items(strItemName).PerformClick()
+                   mnu.Close()
+               End Sub)
+    End Sub
 
     ''' <summary>Signs in holding Ctrl, so the console asks for the special login password and the program sends OPER.</summary>
     Friend Shared Sub SignInAsOper(strNick As String, strPassword As String, strOperPassword As String)
