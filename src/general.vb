@@ -1010,9 +1010,7 @@ Module general
     Public Sub ShowChannelWindow(ByVal strChannel As String)
         For Each frm As chatfrm In My.Application.OpenForms.OfType(Of chatfrm)
             If String.Compare(frm.strChatChannelLCase, strChannel, True) = 0 Then
-                frm.Hide()
-                frm.Show()
-                frm.BringToFront() 'Showing it again does not bring an MDI child to the front
+                frm.Activate() 'Hiding and showing it again does not bring an MDI child to the front
                 Exit For
             End If
         Next

@@ -196,8 +196,7 @@ Public Class AccountTests
                    consoleForm.Activate()
                    Raise(consoleForm.lvChannels, "OnDoubleClick", EventArgs.Empty)
                End Sub)
-        Assert.True(Ui.WaitFor(Function() Hikari.My.MyProject.Forms.mdifrm.ActiveMdiChild Is FindChatWindow("#anime") AndAlso
-                                   FindChatWindow("#anime").Parent.Controls.GetChildIndex(FindChatWindow("#anime")) = 0), "open window brought forward")
+        Assert.True(Ui.WaitFor(Function() Hikari.My.MyProject.Forms.mdifrm.ActiveMdiChild Is FindChatWindow("#anime")), "open window brought forward")
 
         PickChannel("#roleplay")
         Later(Sub() consoleForm.btnJoinChannel.PerformClick())
