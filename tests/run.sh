@@ -20,8 +20,9 @@ grep -q '^ready' "$state/server.log" || { cat "$state/server.log"; echo "0 passe
 
 cd "$root/tests/Hikari.Tests/bin/Debug/net48" || exit 1
 # Mono's Windows Forms can hang at exit once the runner is done: the summary is read from the log,
-# and a runner still there 30 s after it is stopped.
-timeout 3600 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Hikari.Tests.dll -noshadow -parallel none > "$state/tests.log" 2>&1 &
+# and a runner still there 30 s after it is stopped. No test domain (-noappdomain): unloading one with
+# the UI thread still in it could end the runner before its summary.
+timeout 3600 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" Hikari.Tests.dll -noshadow -noappdomain -parallel none > "$state/tests.log" 2>&1 &
 tests=$!
 tail -f "$state/tests.log" --pid=$tests &
 while kill -0 $tests 2>/dev/null && ! grep -q 'TEST EXECUTION SUMMARY' "$state/tests.log"; do sleep 2; done
