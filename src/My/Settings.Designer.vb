@@ -27,7 +27,7 @@ Namespace My
 #End If
 #End Region
 
-'Mono writes the settings that are still at their defaults as empty values: hand each value in
+        'Mono writes the settings that are still at their defaults as empty values: hand each value in
         'again so that it is written out as it is.
         Public Overrides Sub Save()
             For Each objValue As Global.System.Configuration.SettingsPropertyValue In Me.PropertyValues
