@@ -72,6 +72,7 @@ Partial Module general
       Await cmdSendCTCP(strUser, "harmonizeme", "")
       CreateChatBox(formhandling.strActiveChannelOrPM_LCase, "Harmonize request sent to " & strUser & "...", TextType.Error)
     Catch ex As Exception
+      CreateChatBox(formhandling.strActiveChannelOrPM_LCase, "Harmonization: Server connection could not be initiated, please try again later", TextType.Error)
     Finally
       ASPClient.DefaultRequestHeaders.Remove("HarmonizeUser")
     End Try
