@@ -101,7 +101,7 @@ Module Sha1Encryption
 
         Try
             Dim strSubString As String
-            For intI As Int16 = 0 To strHex.Length - 1 Step 2
+            For intI As Integer = 0 To strHex.Length - 1 Step 2
                 strSubString = strHex.Substring(intI, 2)
                 strValue += Convert.ToChar(Convert.ToUInt32(strSubString, 16)).ToString
             Next
@@ -186,10 +186,14 @@ Module Sha1Encryption
             ReDim arrPlainTextBytes(arrCipherTextBytes.Length - 1)
 
             ' Start decrypting.
-            Dim intDecryptedByteCount As Integer =
-                objCrypt.Read(arrPlainTextBytes,
-                              0,
-                              arrPlainTextBytes.Length)
+            Dim intDecryptedByteCount As Integer = 0
+            Dim intReadCount As Integer
+            Do
+                intReadCount = objCrypt.Read(arrPlainTextBytes,
+                              intDecryptedByteCount,
+                              arrPlainTextBytes.Length - intDecryptedByteCount)
+                intDecryptedByteCount += intReadCount
+            Loop While intReadCount > 0
 
             ' Convert decrypted data into a string. 
             ' Let us assume that the original plaintext string was UTF8-encoded.
