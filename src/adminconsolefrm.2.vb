@@ -211,7 +211,7 @@ Public Class adminconsolefrm
 
     Private Async Sub SOPAOPHOPVOPBOTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SOPToolStripMenuItem.Click, AOPToolStripMenuItem.Click, HOPToolStripMenuItem.Click, VOPToolStripMenuItem.Click, BOTToolStripMenuItem.Click
         If Verify_Hikari_Online() = False Then Exit Sub
-        Dim sopAction As String = SOPToolStripMenuItem.Text
+        Dim sopAction As String = DirectCast(sender, ToolStripItem).Text
         Try
             ' The subcommand comes from the text of the control that opened menuSOP, not from the
             ' clicked item. Any text other than Add, Del, Clear or List sends nothing.
