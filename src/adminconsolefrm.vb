@@ -422,6 +422,8 @@ Public Class adminconsolefrm
                       "Select No to unlock the topic" & vbCrLf & "Select Cancel to make no changes",
                      MsgBoxStyle.AbortRetryIgnore + vbInformation + vbOKCancel, "Lock Topic")
 
+            If strValue <> MsgBoxResult.Yes AndAlso strValue <> MsgBoxResult.No Then Exit Sub
+
             EnableDelayTimer()
 
             ' Only Yes or No sends a command. Any other result sends nothing.

@@ -59,7 +59,7 @@ Public Class ControlPanelTests
             Assert.True(ConsoleShows(panel, "-ChanServ- Topic lock option for #cprules is now ON."))
             Click(panel.btnLockTopic)
             Ui.TakeMessage(DialogResult.Cancel)
-            Assert.True(Ui.WaitFor(Function() Not panel.btnLockModes.Enabled), "Cancel also starts the pause")
+            Assert.False(Ui.WaitFor(Function() Not panel.btnLockModes.Enabled, 2), "Cancel starts no pause")
             Click(panel.btnLockModes)
             FlowerTests.TakeInput("'off'")
             Assert.True(ConsoleShows(panel, "-ChanServ- Mode lock on channel #cprules removed."))
