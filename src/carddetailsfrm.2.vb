@@ -1,4 +1,3 @@
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class carddetailsfrm
     Inherits System.Windows.Forms.Form
 
@@ -20,6 +19,7 @@ Partial Public Class carddetailsfrm
             End Select
         Catch ex As Exception
             LinkLabelReport.Enabled = False
+            MessageBox.Show("Could not submit the report at this time. Please email us instead from www.petalportal.example", "Please Email Us", MessageBoxButtons.OK)
         End Try
     End Sub
 
