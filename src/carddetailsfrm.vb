@@ -55,7 +55,7 @@ Public Class carddetailsfrm
                 Else
 
                     ' Disabled before the await so a second click cannot send a duplicate report.
-                    ' It is never re-enabled, on success, failure or exception.
+                    ' It is re-enabled only when an exception is thrown, so the report can be retried.
                     LinkLabelReport.Enabled = False
 
                     If Await general.ReportProblem(CardDetails.strCardID, True, False, "") Then
@@ -73,7 +73,8 @@ Public Class carddetailsfrm
 
             Catch ex As Exception
 
-                LinkLabelReport.Enabled = False
+                LinkLabelReport.Enabled = True
+                MessageBox.Show("Could not submit the report: " & ex.Message & vbNewLine & "Please try again.", "Report Not Sent", MessageBoxButtons.OK)
 
             End Try
 
