@@ -1,3 +1,5 @@
+Imports System.Net.Http
+
 Partial Public Module cardsmdl
     Public Async Function GetCardsList(ByVal _CardCategory As String) As Task(Of List(Of cardsmdl.SplitType))
         ' Returns Nothing for a blank category, an empty reply or any exception, never an empty
@@ -88,6 +90,7 @@ SkipAssigning:
             frm.Show()
             Return
         Catch ex As Exception
+            MessageBox.Show("Unable to display card #" & imgStruct.strCardID & vbNewLine & "Please try again later." & vbNewLine & vbNewLine & "Error description: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
         Finally
             ' Runs even when the header was never added; HttpHeaders.Remove then returns False and
@@ -110,7 +113,7 @@ SkipAssigning:
             Dim bolHaveForm As Boolean
             sentThumbnails = _SentThumbnails
             ' Everything up to the first "-" is dropped, leaving a comma list of card IDs.
-            Dim intColonLocation As Short = sentThumbnails.IndexOf("-")
+            Dim intColonLocation As Integer = sentThumbnails.IndexOf("-")
             If intColonLocation = -1 Then Return False
             sentThumbnails = sentThumbnails.Remove(0, intColonLocation + 1)
             Dim strlistCheck As New List(Of String)
@@ -130,9 +133,14 @@ SkipAssigning:
                 End If
             Next
             Dim strCachedToSend As String = String.Join(",", lstRetVal)
-            general.ASPClient.DefaultRequestHeaders.Add("SellerNickname", strFromToCache)
-            general.ASPClient.DefaultRequestHeaders.Add("ClientCached", strCachedToSend)
-            bytResult = Await general.ASPClient.GetByteArrayAsync(New Uri("https://chatservice.example/app4/user.ashx?action=store-get"))
+            Using reqStore As New HttpRequestMessage(HttpMethod.Get, New Uri("https://chatservice.example/app4/user.ashx?action=store-get"))
+                reqStore.Headers.Add("SellerNickname", strFromToCache)
+                reqStore.Headers.Add("ClientCached", strCachedToSend)
+                Using respStore As HttpResponseMessage = Await general.ASPClient.SendAsync(reqStore)
+                    respStore.EnsureSuccessStatusCode()
+                    bytResult = Await respStore.Content.ReadAsByteArrayAsync()
+                End Using
+            End Using
             strResult = general_2.BytesToString(bytResult)
             If String.IsNullOrWhiteSpace(strResult) = True Then Return False
             If strResult.StartsWith("error-cardfilenotfound") = True Then
