@@ -444,12 +444,15 @@ Public Module cardsmdl
             Dim bytes As Byte()
             Dim _uri As New Uri("https://cards-service.example/app4/user.ashx")
             Dim strURL As String = "https://cards-service.example/app4/user.ashx?action=thumbnails-get"
-            ' DefaultRequestHeaders belongs to the shared ASPClient, so the header is added per
-            ' call and removed in Finally. Any other request sent while this one is pending also
-            ' carries it.
-            ASPClient.DefaultRequestHeaders.Add("Cards", strCardIDs_CommaSeparated)
-
-            bytes = Await ASPClient.GetByteArrayAsync(strURL)
+            ' The header is set on this request only, so overlapping requests on the shared
+            ' ASPClient do not carry each other's values.
+            Using ThumbnailsRequest As New HttpRequestMessage(HttpMethod.Get, strURL)
+                ThumbnailsRequest.Headers.Add("Cards", strCardIDs_CommaSeparated)
+                Using ThumbnailsResponse As HttpResponseMessage = Await ASPClient.SendAsync(ThumbnailsRequest)
+                    ThumbnailsResponse.EnsureSuccessStatusCode()
+                    bytes = Await ThumbnailsResponse.Content.ReadAsByteArrayAsync()
+                End Using
+            End Using
             If IsNothing(bytes) Then Return Nothing
             Dim jdSplits As New List(Of SplitType)
             jdSplits = general_2.SplitMultiByte(bytes, strCardIDs_CommaSeparated)
@@ -564,7 +567,8 @@ Public Module cardsmdl
             NewProductWindow.Show()
 
         Catch ex As Exception
-
+            MessageBox.Show("Unable to display card #" + CardDetails.strCardID + vbNewLine + "Please try again later." + vbNewLine + vbNewLine + "Error description: " + ex.Message,
+                            "Error #259", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Finally
             ' Removes the header from the shared client even when it was never added, so no later
             ' request carries a stale seller.
@@ -623,12 +627,18 @@ Public Module cardsmdl
             Next
 
             Dim strX As String = String.Join(",", lstX)
-            ' These headers sit on the shared ASPClient, so they are removed in Finally. Any other
-            ' request sent while this one is pending also carries them.
-            ASPClient.DefaultRequestHeaders.Add("SellerNickname", strNick)
-            ASPClient.DefaultRequestHeaders.Add("ClientCached", strX)
+            ' These headers are set on this request only, so overlapping requests on the shared
+            ' ASPClient do not carry each other's values.
             Dim strURL As New Uri("https://cards-service.example/app4/user.ashx?action=store-get")
-            Dim bytes As Byte() = Await ASPClient.GetByteArrayAsync(strURL)
+            Dim bytes As Byte() = Nothing
+            Using StoreRequest As New HttpRequestMessage(HttpMethod.Get, strURL)
+                StoreRequest.Headers.Add("SellerNickname", strNick)
+                StoreRequest.Headers.Add("ClientCached", strX)
+                Using StoreResponse As HttpResponseMessage = Await ASPClient.SendAsync(StoreRequest)
+                    StoreResponse.EnsureSuccessStatusCode()
+                    bytes = Await StoreResponse.Content.ReadAsByteArrayAsync()
+                End Using
+            End Using
             Dim strText As String = BytesToString(bytes)
             ' we also need to receive the thumbnails! SURPRISE HOUR (I aws hoping to have 10 lines only!) =D
             ' you must receive the buy window name and cost for each card too
