@@ -137,9 +137,8 @@ Partial Public Class cardviewerfrm
                     'Issue downloading the list... so just show what WAS already cached anyway
                     btnNextPage.Enabled = False
                     btnPreviousPage.Enabled = False
-                    ' Exit Try skips the display loop, so nothing is added for this page; Finally
-                    ' still runs.
-                    Exit Try
+                    ' The display loop below still runs, so cached thumbnails are shown; cards not
+                    ' downloaded get no tile.
                 Else
                     ' Downloaded entries are matched to the requested IDs by position, so the
                     ' reply must keep the requested order and hold no more entries than
@@ -215,6 +214,7 @@ Partial Public Class cardviewerfrm
                 btnPreviousPage.Enabled = True
             End If
         Catch ex As Exception
+            MessageBox.Show("Could not load this page of cards." & Environment.NewLine & ex.Message, "Cards", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             ' Cleared in Finally so a failed or aborted load never leaves the form marked busy.
             bolBusy = False
