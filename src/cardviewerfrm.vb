@@ -142,10 +142,11 @@ Public Class cardviewerfrm
     ''' and leaves the panel empty.
     ''' </summary>
     Private Sub ShowCardThumbnailsInCategory(strCategory As String)
+        Dim bolLoadStarted As Boolean = False
         Try
             lstCurrentFileListing.Clear()
             RemoveAllLinkLabelHandlers()
-            FlowLayoutPanel1.Controls.Clear()
+            ClearCardPanels()
             ImageList1.Images.Clear()
             Dim tmpCardDetails As New CardDetailsHolder
             For Each strCardID As String In AllOwnedCards
@@ -164,13 +165,16 @@ Public Class cardviewerfrm
             Else
                 intFileListIndex = 0
                 intCurrentPage = 1
+                bolBusy = True
+                bolLoadStarted = True
                 ShowThumbnailsFromCurrentIndex()
             End If
 
         Catch ex As Exception
 
         Finally
-            bolBusy = False
+            ' Once started, the thumbnail load clears bolBusy when it finishes.
+            If Not bolLoadStarted Then bolBusy = False
         End Try
 
     End Sub
@@ -277,10 +281,18 @@ Public Class cardviewerfrm
         End Try
 
     End Sub
+    Private Sub ClearCardPanels()
+        Dim oldPanels() As Control = FlowLayoutPanel1.Controls.Cast(Of Control).ToArray()
+        FlowLayoutPanel1.Controls.Clear()
+        For Each oldPanel As Control In oldPanels
+            oldPanel.Dispose()
+        Next
+    End Sub
     Private Sub GoToPage(intNewPage As Int16)
+        Dim bolLoadStarted As Boolean = False
         Try
             RemoveAllLinkLabelHandlers()
-            FlowLayoutPanel1.Controls.Clear()
+            ClearCardPanels()
             ImageList1.Images.Clear()
             If lstCurrentFileListing.Count = 0 Then
                 btnNextPage.Enabled = False
@@ -299,14 +311,17 @@ Public Class cardviewerfrm
             GetTotalPages()
             ' Clamps to the last page, e.g. after deletions shrink the listing.
             If intTotalPages < intNewPage Then intNewPage = intTotalPages
+            intCurrentPage = intNewPage
             ' Pages are 1-based: page 3 starts at index 10 * (3 - 1) = 20.
             intFileListIndex = IconTotalDisplay * (intNewPage - 1)
+            bolLoadStarted = True
             ShowThumbnailsFromCurrentIndex()
 
         Catch ex As Exception
 
         Finally
-            bolBusy = False
+            ' Once started, the thumbnail load clears bolBusy when it finishes.
+            If Not bolLoadStarted Then bolBusy = False
         End Try
 
     End Sub
@@ -338,11 +353,11 @@ Public Class cardviewerfrm
         ' 3; 20 cards give 2 with no fraction.
         intTotalPages = lstCurrentFileListing.Count / 10
 
-        Dim strTotalPages As String = CStr(intTotalPages)
-        ' The round-up only happens when CStr writes the fraction with a period.
+        Dim strTotalPages As String = intTotalPages.ToString(System.Globalization.CultureInfo.InvariantCulture)
+        ' The fraction is written with a period whatever the current culture.
         Dim x As Integer = strTotalPages.IndexOf(".")
         If x > -1 Then
-            Dim aTmp As New Decimal(Double.Parse(strTotalPages))
+            Dim aTmp As New Decimal(Double.Parse(strTotalPages, System.Globalization.CultureInfo.InvariantCulture))
             aTmp = Math.Ceiling(aTmp)
             intTotalPages = Convert.ToDouble(aTmp)
         End If
@@ -428,7 +443,7 @@ Public Class cardviewerfrm
     Private Sub ResetToDefault()
         lstCurrentFileListing.Clear()
         RemoveAllLinkLabelHandlers()
-        FlowLayoutPanel1.Controls.Clear()
+        ClearCardPanels()
         lblStatusTotalCards.Text = "Click on a category to start viewing cards"
         lblStatusPages.Text = "Ready"
         btnPreviousPage.Enabled = False
@@ -530,19 +545,21 @@ Public Class cardviewerfrm
     End Function
     Shared Function ReadBinaryData(path As String) As Byte()
         ' Create a FileStream object.
-        Dim fs As New IO.FileStream(path, IO.FileMode.Open)
+        Dim fs As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
 
         ' Use a BinaryReader.
         Dim br As New IO.BinaryReader(fs)
+        Try
+            ' Read the entire file data in one go.
+            Dim fileSizeInBytes As Integer = FileSize(path)
+            Dim data() As Byte = br.ReadBytes(fileSizeInBytes)
 
-        ' Read the entire file data in one go.
-        Dim fileSizeInBytes As Integer = FileSize(path)
-        Dim data() As Byte = br.ReadBytes(fileSizeInBytes)
-
-        fs.Close()
-        br.Close()
-        ' Return the array.
-        Return data
+            ' Return the array.
+            Return data
+        Finally
+            fs.Close()
+            br.Close()
+        End Try
     End Function
     Private Sub DoubleClickListView()
 
@@ -739,11 +756,11 @@ Public Class cardviewerfrm
                 downloadTask = DownloadCardID_Thumbnails(strDownloadFiles)
                 locDels = Await downloadTask
 
-                ' Nothing means the download failed; no panels are added for this page.
+                ' Nothing means the download failed; the cached thumbnails are still shown.
                 If IsNothing(locDels) Then
                     btnNextPage.Enabled = False
                     btnPreviousPage.Enabled = False
-                    Exit Sub
+                    locDels = New List(Of SplitType)
                 End If
                 For indd As Int16 = 0 To locDels.Count - 1
                     ImageFromFile = Nothing
@@ -801,7 +818,7 @@ Public Class cardviewerfrm
                 btnPreviousPage.Enabled = True
             End If
         Catch ex As Exception
-
+            MessageBox.Show("Could not load this page of cards." & Environment.NewLine & ex.Message, "Cards", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             bolBusy = False
             ' Repeats the button checks so they are applied even when rendering throws.
