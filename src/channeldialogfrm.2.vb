@@ -28,14 +28,16 @@ Partial Public Class channeldialogfrm
 
         ' The limit is resent when it is newly switched on or its number has changed; an
         ' indeterminate box sends nothing.
-        If chkLimitUsers.CheckState = CheckState.Checked Then
-            'Have to check if a number value has changed
-            If chkLimitUsers.CheckState <> intlvalue Or NumericUpDown1.Value <> intUserLimit Then
-                Await SendRawText("MODE " & Tag & " +l " & NumericUpDown1.Value.ToString)
-            End If
-        ElseIf chkLimitUsers.CheckState = CheckState.Unchecked Then
-            If chkLimitUsers.CheckState <> intlvalue Then
-                Await SendRawText("MODE " & Tag & " -l")
+        If (ClientIsOpInChannel(Tag) = True) Or (UserIsNetworkAdmin = True) Then
+            If chkLimitUsers.CheckState = CheckState.Checked Then
+                'Have to check if a number value has changed
+                If chkLimitUsers.CheckState <> intlvalue Or NumericUpDown1.Value <> intUserLimit Then
+                    Await SendRawText("MODE " & Tag & " +l " & NumericUpDown1.Value.ToString)
+                End If
+            ElseIf chkLimitUsers.CheckState = CheckState.Unchecked Then
+                If chkLimitUsers.CheckState <> intlvalue Then
+                    Await SendRawText("MODE " & Tag & " -l")
+                End If
             End If
         End If
 
