@@ -41,12 +41,13 @@ Public Class channelmessagesfrm
                     arr = lstChannelMessages(i).Split(";")
                     str &= "(" & arr(0) & ") (" & arr(1) & ") : " & arr(2) & vbNewLine
                 Next
+                ' Removes the line break added after the last entry, so the file does not end with an
+                ' empty line.
+                str = str.Substring(0, str.Length - vbNewLine.Length)
+                IO.File.WriteAllText(sfd.FileName, str)
             End If
-            ' Removes the line break added after the last entry, so the file does not end with an
-            ' empty line.
-            str = str.Substring(0, str.Length - vbNewLine.Length)
-            IO.File.WriteAllText(sfd.FileName, str)
         Catch ex As Exception
+            MessageBox.Show("Could not save the messages: " & ex.Message, "Save", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
