@@ -168,6 +168,7 @@ Public Class chatfrm
         Dim i As Integer
 
         strKickReason = formhandling.InputBox2("Reason for kick:", "Reason", "Bye", 120, False, False)
+        If strKickReason = "0cancelled0" Then Exit Sub
         strKickReason = strKickReason.Replace(":", "")
         If strKickReason = "" Then strKickReason = "Bye"
         ' The reason is cut to 60 characters after colons are removed, even though the input box
@@ -222,6 +223,7 @@ Public Class chatfrm
 
                 If bolKickBan = True Then
                     strKickReason = formhandling.InputBox2("Reason for kick:", "Reason", "Bye", 120, False, False)
+                    If strKickReason = "0cancelled0" Then Exit Sub
                     strKickReason = strKickReason.Replace(":", "")
                     If strKickReason = "" Then strKickReason = "Bye"
                     If strKickReason.Length > 60 Then
@@ -240,6 +242,7 @@ Public Class chatfrm
                     If strNick = "" Then
                         'all selected
                         For i = 0 To intSelectedItemsCount - 1
+                            If HikariClient.NicknameLCase = Me.ListView1.SelectedItems(i).Name.ToLower Then Continue For
                             ' For each user the ban is set before the kick.
                             Await HikariClient.SendRawText("MODE " & strChannel & " +b " & Me.ListView1.SelectedItems(i).Name)
                             If bolKickBan = True Then
@@ -282,6 +285,7 @@ Public Class chatfrm
 
                     If bolKickBan = True Then
                         strKickReason = formhandling.InputBox2("Reason for kick:", "Reason", "Bye", 120, False, False)
+                        If strKickReason = "0cancelled0" Then Exit Sub
                         strKickReason = strKickReason.Replace(":", "")
                         If strKickReason = "" Then strKickReason = "Bye"
                         If strKickReason.Length > 60 Then
@@ -394,20 +398,20 @@ Public Class chatfrm
 
                 If strChatTextLCase.StartsWith("/me ") Then
                     bolIsAction = True
-                    strChatText = strChatText.Substring(4, strChatText.Length - 4)
+                    strChatText = If(strChatText.Length > 4, strChatText.Substring(4, strChatText.Length - 4), "")
                 ElseIf strChatTextLCase = "/me" Then
                     Exit Sub
                 End If
 
                 If strChatTextLCase.StartsWith("/ban ") Then
-                    strChatText = strChatText.Substring(5, strChatText.Length - 5)
+                    strChatText = If(strChatText.Length > 5, strChatText.Substring(5, strChatText.Length - 5), "")
                     If strChatText = "" Then Exit Sub
                     Me.BanUserNick(Me.strChatChannelLCase, strChatText, False)
                     Exit Sub
                 End If
 
                 If strChatTextLCase.StartsWith("/banhost ") Then
-                    strChatText = strChatText.Substring(9, strChatText.Length - 9)
+                    strChatText = If(strChatText.Length > 9, strChatText.Substring(9, strChatText.Length - 9), "")
                     If strChatText = "" Then Exit Sub
                     Me.BanUserHost(Me.strChatChannelLCase, strChatText, False)
                     Exit Sub
@@ -424,7 +428,12 @@ Public Class chatfrm
                     Exit Sub
                 ElseIf strChatTextLCase.StartsWith("/clear") Then
                     general.MainChatRemoveAllLinkLabelHandlers(Me.MainFlowLayoutPanel)
+                    Dim ctlRemoved(Me.MainFlowLayoutPanel.Controls.Count - 1) As Control
+                    Me.MainFlowLayoutPanel.Controls.CopyTo(ctlRemoved, 0)
                     Me.MainFlowLayoutPanel.Controls.Clear()
+                    For Each ctl As Control In ctlRemoved
+                        ctl.Dispose()
+                    Next
                     Exit Sub
                 End If
             End If
@@ -507,6 +516,7 @@ Public Class chatfrm
                 general.CreateChatBox(Me.strChatChannelLCase, "Can't G-Line yourself!", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
             Else
                 Dim strReasonForGLine As String = formhandling.InputBox2("Reason for G-line", strUserInQuestionNick, "No Reason Specified", 50, False, False)
+                If strReasonForGLine = "0cancelled0" Then Exit Sub
                 ' A non-admin is still shown the reason prompt, but nothing is sent. The G-line
                 ' duration is fixed at 5h.
                 If general_2.UserIsNetworkAdmin Then
@@ -529,7 +539,9 @@ Public Class chatfrm
                 general.CreateChatBox(Me.strChatChannelLCase, "Can't Shun yourself!", general.TextType.Notice, "", Me.MainFlowLayoutPanel)
             Else
                 Dim strShunReason As String = formhandling.InputBox2("Reason for Shun", strUserInQuestionNick, "No Reason Specified", 50, False, False)
+                If strShunReason = "0cancelled0" Then Exit Sub
                 Dim strShunDuration As String = formhandling.InputBox2("Shun for how long?", "How long?", "15m", 5, False, False)
+                If strShunDuration = "0cancelled0" Then Exit Sub
                 ' The duration is sent exactly as typed, with 15m as the default.
                 If general_2.UserIsNetworkAdmin Then
                     Await HikariClient.SendRawText("shun +" & strUserInQuestionNick & " " & strShunDuration & " " & strShunReason)
