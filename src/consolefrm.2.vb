@@ -378,9 +378,9 @@ Partial Public Class consolefrm
             Dim intLineBreakCharFlag As Int32 = strScript.IndexOf(vbNewLine, intEndLocation)
             Dim intCharCountToDelete As Int32
 
-            ' When a vbNewLine appears anywhere after the closing bracket, the removal also takes
+            ' When a vbNewLine comes right after the closing bracket, the removal also takes
             ' the two characters after it. Otherwise it stops at the bracket.
-            If intLineBreakCharFlag > -1 Then intCharCountToDelete = 3 Else intCharCountToDelete = 1
+            If intLineBreakCharFlag = intEndLocation + 1 Then intCharCountToDelete = 3 Else intCharCountToDelete = 1
 
             ' strScript is ByRef, so the command is cut out of the caller's text. This is how
             ' "[day-...]", "[timestart-...]" and "[timeend-...]" get stripped before the script is
@@ -766,10 +766,13 @@ Partial Public Class consolefrm
         Dim strWebsite As String = LinkChannelWebsite.Text
 
         'Adding http if not present in the website
-        If strWebsite.StartsWith("http") = False Then strWebsite = "http://" & strWebsite
+        If strWebsite.StartsWith("http://", StringComparison.OrdinalIgnoreCase) = False And strWebsite.StartsWith("https://", StringComparison.OrdinalIgnoreCase) = False Then strWebsite = "http://" & strWebsite
+
+        Dim objUri As Uri = Nothing
+        If Uri.TryCreate(strWebsite, UriKind.Absolute, objUri) = False Then Exit Sub
 
         'Opening internally available websites on its own
-        If strWebsite.StartsWith("http://lounge.example") = True Or strWebsite.StartsWith("http://www.lounge.example") = True Then
+        If objUri.Scheme = Uri.UriSchemeHttp And (String.Equals(objUri.Host, "lounge.example", StringComparison.OrdinalIgnoreCase) Or String.Equals(objUri.Host, "www.lounge.example", StringComparison.OrdinalIgnoreCase)) Then
             'Do Nothing
         Else
             If MessageBox.Show("You are about to visit a site that's not owned or managed by Sakura Lounge." & vbNewLine & _
@@ -779,7 +782,7 @@ Partial Public Class consolefrm
         End If
 
         'Opening the website
-        System.Diagnostics.Process.Start(strWebsite)
+        System.Diagnostics.Process.Start(objUri.AbsoluteUri)
 
     End Sub
 
