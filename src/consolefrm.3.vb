@@ -453,6 +453,7 @@ Partial Public Class consolefrm
             bolRemoveLine = True
             CommandWasFound = True
             strURL_Visit = GetAndRemoveURL(strScript)
+            If strURL_Visit <> "" Then bolRemoveLine = False
             ' Only URLs that start with the fixed prefix are opened. Any other URL is removed from
             ' the script and ignored.
             If strURL_Visit.StartsWith("http://www.chat-site.example") Then
@@ -520,7 +521,7 @@ Partial Public Class consolefrm
         Dim intEnd As Integer = strScript.IndexOf("]")
         If intEnd > -1 Then
             GetAndRemoveURL = strScript.Substring(1, intEnd - 1)
-            strScript = strScript.Remove(0, intEnd + 3)
+            strScript = strScript.Remove(0, Math.Min(intEnd + 3, strScript.Length))
         End If
 
     End Function
@@ -892,7 +893,7 @@ Partial Public Class consolefrm
         'Parses a date like 'Dec-7-2014' and returns the number of days difference to today's day.
         Dim locDateTime As DateTime
 
-        If DateTime.TryParse(strDate, locDateTime) = True Then
+        If DateTime.TryParseExact(strDate, "MMM-d-yyyy", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, locDateTime) = True Then
             Dim span As TimeSpan = Now.Subtract(locDateTime)
             Return span.Days
         Else
