@@ -121,6 +121,7 @@ Partial Public Class consolefrm
             End If
 
         Catch ex As Exception
+            MessageBox.Show("The Hikari store could not be loaded. Please try again later.", "Store", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Async Sub MainConnect()
@@ -225,6 +226,10 @@ Partial Public Class consolefrm
             End If
 
         Catch
+            formhandling.consoleForm.ForceWaitSignin()
+            general.MousePointerDefault()
+            mdifrm.UpdateConsoleDisplay("")
+            MessageBox.Show("Login failed. Please try again.", "Login", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' The captcha answer is cleared after every attempt, successful or not, so it is sent
             ' at most once.
