@@ -18,7 +18,7 @@ Partial Public Class consolefrm
 
         Dim strChannel As String = CStr(lblTitleChannel.Text)
 
-        ' Every exception is swallowed, so a failed join leaves no message and no recent-list
+        ' Any exception shows a message, and a failed join leaves no recent-list
         ' change.
         Try
             If Verify_Hikari_Online() = True Then
@@ -74,6 +74,7 @@ Partial Public Class consolefrm
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show("The channel could not be joined." & vbNewLine & ex.Message, "Hikari", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
