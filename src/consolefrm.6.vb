@@ -157,6 +157,10 @@ Partial Public Class consolefrm
             ConnectIRC()
 
         Catch ex As Exception
+            consoleForm.ForceWaitSignin()
+            MousePointerDefault()
+            MDIFrm.UpdateConsoleDisplay("")
+            MessageBox.Show("A connection could not be established." & vbCrLf & "Please try again later.", "Connection Problem", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Finally
             ' The captcha answer is cleared whatever the outcome, so it is sent with one sign-in
             ' attempt only.
@@ -303,19 +307,22 @@ Partial Public Class consolefrm
 
     Private Sub LoginDetailsPanel_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles LoginDetailsPanel.Paint
         ' Both gradient colours are AliceBlue, so the panel gets a solid fill.
-        Dim ps As New Drawing.Drawing2D.LinearGradientBrush(CType(sender, Control).ClientRectangle, _
+        Using ps As New Drawing.Drawing2D.LinearGradientBrush(CType(sender, Control).ClientRectangle, _
                                                             Color.AliceBlue, _
                                                             Color.AliceBlue, _
                                                             Drawing.Drawing2D.LinearGradientMode.Horizontal)
-        e.Graphics.FillRectangle(ps, sender.Clientrectangle)
+            e.Graphics.FillRectangle(ps, sender.Clientrectangle)
+        End Using
     End Sub
 
 
     Private Sub btnCreateNewAccount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateNewAccount.Click
-        With New registerfrm
-            .Show_CreateNewAccount()
-            .ShowDialog()
-        End With
+        Using frmRegister As New registerfrm
+            With frmRegister
+                .Show_CreateNewAccount()
+                .ShowDialog()
+            End With
+        End Using
     End Sub
 
     Private Async Sub cmd_JoinChannel(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnJoinRoom.Click
@@ -353,13 +360,11 @@ Partial Public Class consolefrm
                 If bolResult Then
                     'Successfully joined channel
                     Dim intIndex1 As Int16 = lstRecentChannelsList.IndexOf(strChannelLwr)
-                    If intIndex1 > -1 Then
-                        lstRecentChannelsList.RemoveAt(intIndex1)
-                        ' The list holds at most 10 names. The oldest is at index 0 and the newest
-                        ' at the end.
-                        If lstRecentChannelsList.Count >= 10 Then lstRecentChannelsList.RemoveAt(0)
-                        lstRecentChannelsList.Add(strChannelLwr)
-                    End If
+                    If intIndex1 > -1 Then lstRecentChannelsList.RemoveAt(intIndex1)
+                    ' The list holds at most 10 names. The oldest is at index 0 and the newest
+                    ' at the end.
+                    If lstRecentChannelsList.Count >= 10 Then lstRecentChannelsList.RemoveAt(0)
+                    lstRecentChannelsList.Add(strChannelLwr)
                 End If
             End If
 
