@@ -85,6 +85,7 @@ Module formhandling
         End If
 
         frmInputBox.ShowDialog()
+        frmInputBox.Dispose()
 
         ' Only the exact reason "CancelButton" counts as a cancel; any other close returns the
         ' stored answer.
