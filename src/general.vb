@@ -160,7 +160,7 @@ Module general
                 frmWhichForm.MarketPanelRemove(strUser)
                 If bolShowQuits = True Then
                     If QuitMsg <> "" Then
-                        CreateChatBox(frmWhichForm.strChatChannelLCase, strUser & " has quit", general.TextType.Quit, , frmWhichForm.MainFlowLayoutPanel)
+                        CreateChatBox(frmWhichForm.strChatChannelLCase, strUser & " has quit (" & QuitMsg & ")", general.TextType.Quit, , frmWhichForm.MainFlowLayoutPanel)
                     Else
                         CreateChatBox(frmWhichForm.strChatChannelLCase, strUser & " has quit", general.TextType.Quit, , frmWhichForm.MainFlowLayoutPanel)
                     End If
@@ -270,6 +270,7 @@ Module general
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show("Could not save the chat session." & vbNewLine & vbNewLine & ex.Message, "Save error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
@@ -725,11 +726,13 @@ Module general
         If DirectFlowLayoutPanel.Controls.Count = MaxChatBoxes Then
             Dim intIndex As Short = 50
             Do
-                For Each item In DirectFlowLayoutPanel.Controls.OfType(Of LinkLabel)()
+                Dim pnlOld As Control = DirectFlowLayoutPanel.Controls(intIndex)
+                For Each item In pnlOld.Controls.OfType(Of LinkLabel)()
                     LinkLabelControl = TryCast(item, LinkLabel)
                     ManageHandleForLinkLabel(LinkLabelControl, False)
                 Next
                 DirectFlowLayoutPanel.Controls.RemoveAt(intIndex)
+                pnlOld.Dispose()
                 intIndex -= 1
             Loop Until intIndex < 0
         End If
@@ -1152,7 +1155,10 @@ Module general
         Try
             If IsNothing(ByteArr) = False Then
                 NewMStream = New IO.MemoryStream(ByteArr)
-                Return Image.FromStream(NewMStream)
+                Dim NewImageFromStream As Image = Image.FromStream(NewMStream)
+                ' The stream stays open for the life of the image, so it is not disposed here.
+                NewMStream = Nothing
+                Return NewImageFromStream
             Else
                 Return Nothing
             End If
@@ -1227,16 +1233,15 @@ Module general
                 strReportSubject = String.Format("{0}:{1}", strProfileImageNumber, strCardID_Or_ProfileNickname)
             End If
 
-            ASPClient.DefaultRequestHeaders.Add("ReportSubject", strReportSubject)
-            strReportReadFromTask = Await ASPClient.GetStringAsync(ReportUri)
+            strReportReadFromTask = Await GetStringWithHeaderAsync(ReportUri, "ReportSubject", strReportSubject)
             ' Only a reply starting with "ok" counts as success; network errors also return False.
             Return strReportReadFromTask.StartsWith("ok")
 
         Catch ex As Exception
             Return False
         Finally
-            ' The header is removed on every path, including failures, so the next request on the
-            ' shared client does not carry a stale subject.
+            ' Any subject left in the shared client's default headers is removed on every path, so
+            ' the next request on the shared client does not carry a stale subject.
             ASPClient.DefaultRequestHeaders.Remove("ReportSubject")
         End Try
     End Function
@@ -1246,8 +1251,7 @@ Module general
         Dim strHarmonizePrepareResponse As String
         Dim strOut As String
         Try
-            ASPClient.DefaultRequestHeaders.Add("HarmonizeUser", strRemoteNick)
-            strHarmonizePrepareResponse = Await ASPClient.GetStringAsync(HarmonizeUri)
+            strHarmonizePrepareResponse = Await GetStringWithHeaderAsync(HarmonizeUri, "HarmonizeUser", strRemoteNick)
 
             strOut = strHarmonizePrepareResponse
             ' The server must accept the prepare step before the CTCP goes to the remote user. Any
@@ -1270,9 +1274,11 @@ Module general
             Await cmdSendCTCP(strRemoteNick, "harmonizeme", "")
             general.CreateChatBox(strActiveChannelOrPM_LCase, "Harmonize request sent to " & strRemoteNick & "...", 1)
         Catch ex As Exception
+            general.CreateChatBox(strActiveChannelOrPM_LCase, _
+                                  "Harmonization: Server connection could not be initiated, please try again later", 1)
         Finally
-            ' The header is added to the shared client's default headers, so it is removed on
-            ' every path to keep it off later requests.
+            ' Any copy of the header in the shared client's default headers is removed on every
+            ' path to keep it off later requests.
             ASPClient.DefaultRequestHeaders.Remove("HarmonizeUser")
         End Try
     End Sub
@@ -1291,6 +1297,16 @@ Module general
         End Try
     End Function
 
+    Friend Async Function GetStringWithHeaderAsync(ByVal RequestUri As Uri, ByVal strHeaderName As String, ByVal strHeaderValue As String) As Task(Of String)
+        Using HeaderRequest As New HttpRequestMessage(HttpMethod.Get, RequestUri)
+            HeaderRequest.Headers.Add(strHeaderName, strHeaderValue)
+            Using HeaderResponse As HttpResponseMessage = Await ASPClient.SendAsync(HeaderRequest)
+                HeaderResponse.EnsureSuccessStatusCode()
+                Return Await HeaderResponse.Content.ReadAsStringAsync()
+            End Using
+        End Using
+    End Function
+
     Public Async Sub FlowerCatch(ByVal strText As String)
         Dim FlowerCatchUri As System.Uri
         Dim strRandID As String
@@ -1306,12 +1322,11 @@ Module general
         Try
             FlowerCatchUri = New Uri(strASPUrl + "user.ashx?action=flower-catch")
 
-            ASPClient.DefaultRequestHeaders.Add("Secret", strRandID)
             ' The busy flag is set only after the request is built and cleared by
             ' FlowerCatchCheckResponse's Finally or by the Catch below, so a second catch cannot
             ' start while one is pending.
             bolFlowerCatchBusy = True
-            strFlowerCatchResponse = Await ASPClient.GetStringAsync(FlowerCatchUri)
+            strFlowerCatchResponse = Await GetStringWithHeaderAsync(FlowerCatchUri, "Secret", strRandID)
             FlowerCatchCheckResponse(strFlowerCatchResponse)
         Catch ex As Exception
             bolFlowerCatchBusy = False
