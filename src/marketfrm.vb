@@ -123,6 +123,16 @@ Public Class marketfrm
             ' RemoveByKey removes the first control with this name and detaches it without
             ' disposing it.
             FlowLayoutPanel1.Controls.RemoveByKey("Panel" + strCardID)
+            ' Only a sold card's panel holds its own greyed image; the colour thumbnail stays shared.
+            For Each pbControl As PictureBox In mainPanel.Controls.OfType(Of PictureBox)()
+                If Not IsNothing(pbControl.Image) AndAlso lstSoldCardIDs.Contains(strCardID) Then
+                    Dim imgOld As Image = pbControl.Image
+                    pbControl.Image = Nothing
+                    imgOld.Dispose()
+                End If
+            Next
+            ' Disposed after the click that led here has finished.
+            BeginInvoke(New MethodInvoker(AddressOf mainPanel.Dispose))
 
             RemoveHandler btncontrol.Click, AddressOf RemoveCardClicked
         Catch ex As Exception
@@ -249,6 +259,8 @@ Public Class marketfrm
                             Else
                                 strChangedFrom_ColorName = String.Empty
                             End If
+                        Else
+                            strChangedFrom_ColorName = String.Empty
                         End If
                         If strChangedFrom_ColorName <> String.Empty Then
                             AppendStatus("The " + strChangedFrom_ColorName + " point for card ID #" + cardControlPanel.Tag.ToString + " has been changed from " + decVal.ToString + " to " + decApprovedVal.ToString + ", to reflect a server-approved selling price.")
@@ -257,7 +269,7 @@ Public Class marketfrm
                         ' The approved value must lie within the control's Minimum and Maximum.
                         ' Otherwise the setter throws and the remaining cards keep their old
                         ' values.
-                        cardNumericControl.Value = decApprovedVal
+                        If decApprovedVal > -1 Then cardNumericControl.Value = decApprovedVal
                     Next
                 Else
                     AppendStatus("An error has occurred while trying to make card ID #" + cardControlPanel.Tag.ToString + " available for sale")
