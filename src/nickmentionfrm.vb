@@ -47,10 +47,10 @@ Public Class nickmentionfrm
   Public Sub AddTextToListView(ByVal text As String)
     If text.Contains(";") Then
       Try
-        Dim result() As String = text.Split(";"c)
+        Dim result() As String = text.Split(New Char() {";"c}, 4)
         ' Entries are "time;channel;who;message". Inserting at index 0 puts the last entry of the
-        ' log at the top. Only four fields are shown, so message text after a further semicolon is
-        ' not displayed.
+        ' log at the top. The split stops at four fields, so semicolons inside the message are
+        ' kept as part of the message.
         Me.ListView1.Items.Insert(0, result(0), 0)
         Me.ListView1.Items(0).SubItems.Add(result(1))
         Me.ListView1.Items(0).SubItems.Add(result(2))
@@ -176,6 +176,7 @@ Public Class nickmentionfrm
           If Not String.IsNullOrWhiteSpace(saveLog.FileName) Then System.IO.File.WriteAllText(saveLog.FileName, text)
         End If
       Catch ex As Exception
+        MsgBox("The message could not be saved." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, "Save")
       Finally
         If Not IsNothing(saveLog) Then saveLog.Dispose()
       End Try
@@ -196,6 +197,7 @@ Public Class nickmentionfrm
     If Me.ListView1.Items.Count <> 0 Then
       If MsgBox("Clear all logs?", MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Confirm") = MsgBoxResult.No Then Exit Sub
       Me.ListView1.Items.Clear()
+      lstNickMentionLog.Clear()
     End If
   End Sub
 End Class
