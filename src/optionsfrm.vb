@@ -537,7 +537,7 @@ Public Class optionsfrm
 
             ' The list holds at most 100 names. When it is full, the loop exits without adding
             ' anything.
-            If general_2.lstVIPFriends.Count >= 100 Then
+            If VIPListBox.Items.Count >= 100 Then
                 MessageBox.Show("Your VIP list is full. The maximum is 100." & vbCrLf & "Try deleting old VIP friends from your list.", "Max reached", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 blnProceed = False
                 Exit Do
@@ -555,7 +555,7 @@ Public Class optionsfrm
                 blnProceed = False
             End If
 
-            If general_2.lstVIPFriends.Contains(strTmpNick) Then
+            If VIPListBox.Items.Contains(strTmpNick) Then
                 MessageBox.Show("'" & strTmpNick & "' already exists in your VIP list.", "Already exists", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 blnProceed = False
             End If
@@ -712,6 +712,7 @@ Public Class optionsfrm
     Private Sub BrowseForFileToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BrowseForFileToolStripMenuItem.Click
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             Try
+                If pb_ChatBackgroundImage.Image IsNot Nothing Then pb_ChatBackgroundImage.Image.Dispose()
                 pb_ChatBackgroundImage.Image = Image.FromFile(OpenFileDialog1.FileName)
                 pb_ChatBackgroundImage.Tag = OpenFileDialog1.FileName
                 bolColorChangesMade = True
