@@ -68,6 +68,9 @@ Partial Public Class privatechatfrm
                             ' Handlers are detached before the controls are cleared, so the
                             ' removed link labels keep no event handlers.
                             general.MainChatRemoveAllLinkLabelHandlers(MainFlowLayoutPanel)
+                            For i As Integer = MainFlowLayoutPanel.Controls.Count - 1 To 0 Step -1
+                                MainFlowLayoutPanel.Controls(i).Dispose()
+                            Next
                             MainFlowLayoutPanel.Controls.Clear()
                             txtChat.Text = ""
                             Exit Sub
