@@ -170,7 +170,12 @@ Public Class privatechatfrm
                     ' Handlers are detached while the link labels can still be reached through
                     ' Controls, because Clear drops them from the collection.
                     MainChatRemoveAllLinkLabelHandlers(MainFlowLayoutPanel)
+                    Dim ctlRemoved(MainFlowLayoutPanel.Controls.Count - 1) As Control
+                    MainFlowLayoutPanel.Controls.CopyTo(ctlRemoved, 0)
                     MainFlowLayoutPanel.Controls.Clear()
+                    For Each ctl As Control In ctlRemoved
+                        ctl.Dispose()
+                    Next
                     txtChat.Text = ""
 
                     Exit Sub
@@ -187,9 +192,6 @@ Public Class privatechatfrm
                 Await HikariClient.CmdSendMessage(strActivePrivateUserLCase, strChatText, False)
             End If
 
-
-            ' This also clears anything typed while the send was awaited.
-            txtChat.Text = ""
 
         ElseIf e.KeyCode = Keys.Up Then
             If lstChatHistory.Count < 3 Then
