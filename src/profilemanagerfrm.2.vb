@@ -13,11 +13,14 @@ Public Class profilemanagerfrm
             ' Hidden first so the label stays hidden when the request fails or returns no usable
             ' icon.
             lblIconApprovalStatus.Visible = False
-            ' The headers go on the client's defaults, so they ride on every request sent through
-            ' it until the Finally block removes them.
-            ASPClient.DefaultRequestHeaders.Add("RequestedNick", HikariClient.Nickname.ToLower)
-            ASPClient.DefaultRequestHeaders.Add("NonVerifiedIcon", "True")
-            Dim resp As Byte() = Await ASPClient.GetByteArrayAsync(aspuri)
+            ' The headers are set on this request alone, so they do not reach other requests
+            ' sent through the client.
+            Dim req As New HttpRequestMessage(HttpMethod.Get, aspuri)
+            req.Headers.Add("RequestedNick", HikariClient.Nickname.ToLower)
+            req.Headers.Add("NonVerifiedIcon", "True")
+            Dim httpResp As HttpResponseMessage = Await ASPClient.SendAsync(req)
+            httpResp.EnsureSuccessStatusCode()
+            Dim resp As Byte() = Await httpResp.Content.ReadAsByteArrayAsync()
             Dim strResponse As String
             Dim blnUnverified As Boolean
             strResponse = System.Text.Encoding.UTF8.GetString(resp)
@@ -116,8 +119,11 @@ Public Class profilemanagerfrm
     Private Async Function StartGetProfileDescription() As Task
         Dim aspuri As New Uri("https://service.example/app4/user.ashx?action=profile-get")
         Try
-            ASPClient.DefaultRequestHeaders.Add("RequestedProfileNick", HikariClient.Nickname)
-            Dim resp As String = Await ASPClient.GetStringAsync(aspuri)
+            Dim req As New HttpRequestMessage(HttpMethod.Get, aspuri)
+            req.Headers.Add("RequestedProfileNick", HikariClient.Nickname)
+            Dim httpResp As HttpResponseMessage = Await ASPClient.SendAsync(req)
+            httpResp.EnsureSuccessStatusCode()
+            Dim resp As String = Await httpResp.Content.ReadAsStringAsync()
             If resp.StartsWith("ok-") Then
                 ' has a profile view
                 Dim description As String
@@ -129,7 +135,7 @@ Public Class profilemanagerfrm
                 txtProfileDescription.Text = strProfileDescriptionRecorder
             End If
         Catch fex As Exception
-
+            MessageBox.Show(fex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ASPClient.DefaultRequestHeaders.Remove("RequestedProfileNick")
             ' The update link starts disabled after every load, whether or not the fetch
@@ -193,6 +199,7 @@ Public Class profilemanagerfrm
             End If
         Catch ex As Exception
             LinkUpdateDescription.Enabled = False
+            MessageBox.Show(ex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ASPClient.DefaultRequestHeaders.Remove("NewProfileDescription")
         End Try
@@ -234,7 +241,7 @@ Public Class profilemanagerfrm
                 Await GetCurrentUserProfileThumbnails()
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ASPClient.DefaultRequestHeaders.Remove("ProfileFileNumbersToDelete")
             bolBusyDeleting = False
