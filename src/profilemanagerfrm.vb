@@ -1,6 +1,7 @@
 Imports System.Text
 Imports System.IO
 Imports System.Threading
+Imports System.Net.Http
 
 Public Class profilemanagerfrm
 
@@ -227,6 +228,7 @@ Public Class profilemanagerfrm
                 UploadImageForm.InitializeImageForUpload(imgUploadType, opem.FileName)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Upload error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             If Not IsNothing(opem) Then opem.Dispose()
         End Try
@@ -295,6 +297,7 @@ Public Class profilemanagerfrm
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ASPClient.DefaultRequestHeaders.Remove("DestinationProfile")
             ASPClient.DefaultRequestHeaders.Remove("ProfileImageFileSize")
@@ -372,9 +375,15 @@ Public Class profilemanagerfrm
         Try
             lblIconApprovalStatus.Visible = False
             'Request headers
-            ASPClient.DefaultRequestHeaders.Add("RequestedNick", HikariClient.Nickname.ToLower)
-            ASPClient.DefaultRequestHeaders.Add("NonVerifiedIcon", "True")
-            Dim bitImageBytes As Byte() = Await ASPClient.GetByteArrayAsync(uriaccount)
+            Dim bitImageBytes As Byte()
+            Using reqIcon As New HttpRequestMessage(HttpMethod.Get, uriaccount)
+                reqIcon.Headers.Add("RequestedNick", HikariClient.Nickname.ToLower)
+                reqIcon.Headers.Add("NonVerifiedIcon", "True")
+                Using respIcon As HttpResponseMessage = Await ASPClient.SendAsync(reqIcon)
+                    respIcon.EnsureSuccessStatusCode()
+                    bitImageBytes = Await respIcon.Content.ReadAsByteArrayAsync()
+                End Using
+            End Using
             Dim strReturn As String = System.Text.Encoding.UTF8.GetString(bitImageBytes)
 
             If strReturn.StartsWith("nv-") Then bolNonVerifiedYet = True
@@ -408,8 +417,7 @@ Public Class profilemanagerfrm
         Catch ex As Exception
             lblIconApprovalStatus.Visible = False
         Finally
-            ' Removal must run even on failure, or later requests would still carry this nick and
-            ' flag.
+            ' Clears any copy of these headers left in the shared defaults.
             ASPClient.DefaultRequestHeaders.Remove("RequestedNick")
             ASPClient.DefaultRequestHeaders.Remove("NonVerifiedIcon")
         End Try
@@ -505,9 +513,14 @@ Public Class profilemanagerfrm
 
         Try
 
-            ASPClient.DefaultRequestHeaders.Add("RequestedProfileNick", HikariClient.Nickname)
-
-            Dim strASPWebsiteresponse As String = Await ASPClient.GetStringAsync(uriaccount)
+            Dim strASPWebsiteresponse As String
+            Using reqDesc As New HttpRequestMessage(HttpMethod.Get, uriaccount)
+                reqDesc.Headers.Add("RequestedProfileNick", HikariClient.Nickname)
+                Using respDesc As HttpResponseMessage = Await ASPClient.SendAsync(reqDesc)
+                    respDesc.EnsureSuccessStatusCode()
+                    strASPWebsiteresponse = Await respDesc.Content.ReadAsStringAsync()
+                End Using
+            End Using
 
             If strASPWebsiteresponse.StartsWith("ok-") Then
                 'Assess the description and let the user know.
@@ -522,7 +535,7 @@ Public Class profilemanagerfrm
             End If
 
         Catch ex As Exception
-            'Just leave it empty then..
+            MessageBox.Show(ex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
 
             ASPClient.DefaultRequestHeaders.Remove("RequestedProfileNick")
@@ -694,6 +707,7 @@ Public Class profilemanagerfrm
 
         Catch ex As Exception
             LinkUpdateDescription.Enabled = False
+            MessageBox.Show(ex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ASPClient.DefaultRequestHeaders.Remove("NewProfileDescription")
         End Try
@@ -749,6 +763,7 @@ Public Class profilemanagerfrm
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Server connect error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ASPClient.DefaultRequestHeaders.Remove("ProfileFileNumbersToDelete")
             bolBusyDeleting = False
