@@ -86,7 +86,7 @@ Partial Public Class profileviewerfrm
                         cardsmdl.dictionary_ProfileImagesFullSize(nickLower) = cachedImages
                     End If
                 Else
-                    cachedImages.Add(newImage)
+                    cachedImages(cacheIndex) = newImage
                     cardsmdl.dictionary_ProfileImagesFullSize(nickLower) = cachedImages
                 End If
             ElseIf responseText.StartsWith("error-notfound") Then
@@ -122,6 +122,7 @@ Partial Public Class profileviewerfrm
             pb_Main.Visible = True
             strImageIndex_CurrentlyViewing = imageIndex
         Catch ex As Exception
+            MessageBox.Show("Could not load the image at this time. Please try again.", "Image Not Loaded", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
             general.ASPClient.DefaultRequestHeaders.Remove("DestinationProfile")
             general.ASPClient.DefaultRequestHeaders.Remove("ProfileImageFileSize")
@@ -267,9 +268,9 @@ Partial Public Class profileviewerfrm
                 MessageBox.Show("Could not submit the report at this time. Please email us instead from www.portal.example", "Please Email Us", MessageBoxButtons.OK)
             End If
         Catch ex As Exception
-            ' After a failure the link stays disabled, so no further report can be sent from this
-            ' view.
-            LinkReportProfile.Enabled = False
+            ' After a failure the link is enabled again so the report can be sent once more.
+            LinkReportProfile.Enabled = True
+            MessageBox.Show("Could not submit the report at this time. Please email us instead from www.portal.example", "Please Email Us", MessageBoxButtons.OK)
         End Try
     End Sub
 
