@@ -428,7 +428,7 @@ Public Class profileviewerfrm
                     End If
                 Else
                     'The image exists; update entry
-                    lstProfileFileImages.Add(strTempImage)
+                    lstProfileFileImages(shrFoundImageIndex) = strTempImage
                     dictionary_ProfileImagesFullSize.Item(strImageKey) = lstProfileFileImages
                 End If
             ElseIf rawMessage.StartsWith("error-notfound") Then
@@ -474,6 +474,9 @@ Public Class profileviewerfrm
             pb_Main.Visible = True
             strImageIndex_CurrentlyViewing = strFileNumber
         Catch ex As Exception
+            pb_Main.Image = Nothing
+            strImageIndex_CurrentlyViewing = String.Empty
+            MessageBox.Show("Could not load the image: " & ex.Message, "An error has occurred", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' Runs on success and on failure, so the shared client never keeps these headers.
             ASPClient.DefaultRequestHeaders.Remove("DestinationProfile")
