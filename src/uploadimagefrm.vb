@@ -47,8 +47,8 @@ Public Class uploadimagefrm
     Private Function AddBorderToImage(ByVal tmpImage As Image) As Image
         Dim border As Single = 1.0F
         Dim tmpPen As New Pen(Color.Black)
+        Dim graphicsHandle As Graphics = Nothing
         Try
-            Dim graphicsHandle As Graphics
             graphicsHandle = Graphics.FromImage(tmpImage)
             tmpPen.Color = Color.Black
             tmpPen.Width = border
@@ -87,6 +87,9 @@ Public Class uploadimagefrm
         Catch ex As Exception
             'Eh this sucks and is lazy and all that but that's fine
             Return tmpImage
+        Finally
+            If graphicsHandle IsNot Nothing Then graphicsHandle.Dispose()
+            tmpPen.Dispose()
         End Try
     End Function
     ''' <summary>
@@ -150,6 +153,8 @@ Public Class uploadimagefrm
             End If
             ' If the type is neither Icon nor Image, b stays False and upload remains disabled.
             btnUploadNow.Enabled = b
+            tmpImage.Dispose()
+            tmpImage = Nothing
             ' The OK button shown after a successful upload is still btnCancel with
             ' DialogResult.Cancel, so that close also returns False.
             If ShowDialog() = DialogResult.Cancel Then
@@ -159,6 +164,8 @@ Public Class uploadimagefrm
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If tmpImage IsNot Nothing Then tmpImage.Dispose()
         End Try
     End Function
     Private Sub uploadimagefrm_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -190,6 +197,7 @@ Public Class uploadimagefrm
         Dim UploadReply As IEnumerable(Of String) = Nothing 'to know what the server replied
         Dim myResult As String = "Error: Could not upload image"
         Dim content As New MultipartFormDataContent()
+        Dim HttpResponse As HttpResponseMessage = Nothing
         Try
             ' Disabled while the request is pending to prevent a second submit. It is not
             ' re-enabled on failure.
@@ -205,7 +213,7 @@ Public Class uploadimagefrm
             End If
             Dim memStream As New MemoryStream(MainByteUpload)
             content.Add(New StreamContent(memStream), "ProfileImage", "File")
-            Dim HttpResponse As HttpResponseMessage = Await ASPClient.PostAsync(strUploadPage, content)
+            HttpResponse = Await ASPClient.PostAsync(strUploadPage, content)
             ' The server's answer is read from the UploadReply response header, not the body, and
             ' the HTTP status code is not checked.
             If HttpResponse.Headers.Count > 0 Then
@@ -256,11 +264,13 @@ Public Class uploadimagefrm
                 End If
             End If
         Catch ex As Exception
-            lblImageStatus.Text = ex.Message
+            myResult = ex.Message
             btnUploadNow.Enabled = False
         Finally
             ' This runs on every path, so myResult is always the final status text.
             lblImageStatus.Text = myResult
+            If HttpResponse IsNot Nothing Then HttpResponse.Dispose()
+            content.Dispose()
         End Try
     End Sub
 
