@@ -19,6 +19,7 @@ Public Class uploadstationfrm
     ''' what gets uploaded.
     ''' </summary>
     Private MainByteUpload As Byte()
+    Private bolUploadInProgress As Boolean
 
 #Region "Image Resizer"
     ''' <summary>
@@ -89,6 +90,7 @@ Public Class uploadstationfrm
                 ' refused, even though the original is large.
                 If ResultBitmap.Width < 220 Or ResultBitmap.Height < 220 Then
                     bolTooSmall = True
+                    ResultBitmap.Dispose()
                     Return Nothing
                 Else
                     bolTooSmall = False
@@ -296,7 +298,7 @@ Public Class uploadstationfrm
         Catch ex As Exception
 
         Finally
-            Panel_Upload.Enabled = True
+            If bolUploadInProgress = False Then Panel_Upload.Enabled = True
         End Try
     End Sub
 
@@ -320,6 +322,7 @@ Public Class uploadstationfrm
         chkBrandNotAvailable.Checked = False
         chkCopyrightNotAvailable.Checked = False
         bolBrandAssociationOK = False
+        strBrandThatWasChecked = String.Empty
         pb_BrandStatus.Image = My.Resources.about_16_h
         txtCardSeries.Text = ""
         txtCardSeries.Tag = ""
@@ -489,14 +492,16 @@ Public Class uploadstationfrm
 #Region "ASPNET Code"
     ''' <summary>
     ''' This is an Async Sub, so btnUpload_Click resumes as soon as the first Await yields. Its
-    ''' Finally re-enables Panel_Upload before the server has replied.
+    ''' Finally leaves Panel_Upload disabled while bolUploadInProgress is set; this Sub re-enables it.
     ''' </summary>
     Private Async Sub UploadCardFile(ByVal bPostArray As Byte())
+        bolUploadInProgress = True
         Dim strBrand As String = txtBrand.Text
         'Send the image bytes over to the server
         Dim uriAddress As New Uri("https://cardhub.example/app4/user.ashx?action=card-add")
         Dim mpostdata As New MultipartFormDataContent
         Dim strReply As IEnumerable(Of String) = Nothing
+        Dim hrm As Net.Http.HttpResponseMessage = Nothing
 
         Try
             'Replace Brand's weird characters. This should put us on a safe zone.
@@ -509,7 +514,7 @@ Public Class uploadstationfrm
             'Prepare and send request
             mpostdata.Add(New StreamContent(imageStream), "Card", "File")
             mpostdata.Headers.Add("CardInfo", strCardInfo)
-            Dim hrm As Net.Http.HttpResponseMessage = Await general.ASPClient.PostAsync(uriAddress, mpostdata)
+            hrm = Await general.ASPClient.PostAsync(uriAddress, mpostdata)
 
             'Read values from Headers
             Dim strReplyText As String
@@ -574,6 +579,11 @@ Public Class uploadstationfrm
         Catch ex As Exception
             MessageBox.Show("Upload Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+        Finally
+            bolUploadInProgress = False
+            Panel_Upload.Enabled = True
+            If hrm IsNot Nothing Then hrm.Dispose()
+            mpostdata.Dispose()
         End Try
 
     End Sub
@@ -590,7 +600,7 @@ Public Class uploadstationfrm
             Dim strReply As String = Await general.ASPClient.GetStringAsync(uriAddress)
 
             ' Any reply that does not start with "ok" counts as not a member. A request that
-            ' throws leaves the icon and bolBrandAssociationOK as the previous check set them.
+            ' throws clears bolBrandAssociationOK and resets the icon.
             If strReply.StartsWith("ok") Then
                 'Brand exists
                 pb_BrandStatus.Image = My.Resources.tick_16_h
@@ -607,11 +617,14 @@ Public Class uploadstationfrm
 
         Catch ex As Exception
             'Cannot retrieve
+            bolBrandAssociationOK = False
+            strBrandThatWasChecked = String.Empty
+            pb_BrandStatus.Image = My.Resources.about_16_h
         Finally
             ' The header is removed in Finally so a failed check cannot leave it on all later
             ' requests.
             general.ASPClient.DefaultRequestHeaders.Remove("BrandCheck")
-            btnUpload.Enabled = True
+            If DelayTimer.Enabled = False Then btnUpload.Enabled = True
         End Try
 
     End Sub
