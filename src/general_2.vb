@@ -345,8 +345,7 @@ Partial Module general_2
         Dim strResponse As String
         Try
             bolPointHarmonizationBusy = True
-            ASPClient.DefaultRequestHeaders.Add("HarmonizeUser", strRemoteNick)
-            strResponse = Await ASPClient.GetStringAsync(HarmonizeUri)
+            strResponse = Await GetStringWithHeaderAsync(HarmonizeUri, "HarmonizeUser", strRemoteNick)
             If strResponse.StartsWith("ok-") = False Then Exit Sub
 
             ' "ok-<kind>;<text>", e.g. "ok-colormatch;Harmonization between ..."
