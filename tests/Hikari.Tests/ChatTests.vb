@@ -83,7 +83,7 @@ Public Class ChatTests
         If arLater IsNot Nothing Then Assert.True(Ui.WaitFor(Function() arLater.IsCompleted), "the last action has finished")
     End Sub
 
-    ''' <summary>Answers the program's input box (InputBox2) when it comes up; returns its message.</summary>
+    ''' <summary>Answers the program's input box (InputBox2) when it comes up (Nothing presses Cancel); returns its message.</summary>
     Private Shared Function Answer(strText As String) As String
         Dim strMessage As String = Nothing
         Dim frmAnswered As inputboxfrm = Nothing
@@ -91,8 +91,12 @@ Public Class ChatTests
                                    Dim frm = Application.OpenForms.OfType(Of inputboxfrm)().FirstOrDefault()
                                    If frm Is Nothing OrElse Not frm.Visible Then Return False
                                    strMessage = frm.lblMessage.Text
-                                   frm.txtInput.Text = strText
-                                   frm.btnOK.PerformClick()
+                                   If strText Is Nothing Then
+                                       frm.btnCancel.PerformClick()
+                                   Else
+                                       frm.txtInput.Text = strText
+                                       frm.btnOK.PerformClick()
+                                   End If
                                    frmAnswered = frm
                                    Return True
                                End Function), "input box for " & strText)
@@ -330,6 +334,9 @@ Public Class ChatTests
             Received(watch, "MODE " & OpChan & " +b opspeer!*@*")
             Ui.Run(Sub() w.BanHostToolStripMenuItem.PerformClick())
             Received(watch, "MODE " & OpChan & " +b *!*@Opspeer.users.hikari")
+            ' Cancelling the reason kicks no one.
+            Later(Sub() w.KickToolStripMenuItem.PerformClick())
+            Assert.Equal("Reason for kick:", Answer(Nothing))
             Later(Sub() w.KickToolStripMenuItem.PerformClick())
             Assert.Equal("Reason for kick:", Answer("too loud"))
             Received(watch, "KICK " & OpChan & " Opspeer :too loud")
