@@ -359,6 +359,13 @@ Public Class AccountTests
         WithReply("ok-short-end", Sub() ClickLink(consoleForm.lblTalkToHikari))
         Assert.Equal("Script content is not long enough!", Ui.TakeMessage())
         Assert.False(Ui.Run(Function() consoleForm.bolLoadedScript))
+
+        ' A link line is taken out on its own, also as the last line of a block.
+        WithReply("ok-" & Ui.Run(Function() Encrypted("[Greeting]") & vbCrLf & Encrypted("[http://elsewhere.example/]") & vbCrLf & Encrypted("After the link") & vbCrLf &
+                                             Encrypted("[http://elsewhere.example/]") & vbCrLf & "-----" & vbCrLf & Encrypted("[Angry]") & vbCrLf & Encrypted("Go away") & vbCrLf) & "-end" & vbCrLf,
+                  Sub() ClickLink(consoleForm.lblTalkToHikari))
+        Assert.True(Ui.WaitFor(Function() consoleForm.lblChat.Text.Trim() = "After the link"), "line after the link typed")
+        Assert.True(TalkUntilOptions())
         Session.SignOut() ' forgets the made-up script
     End Sub
 
