@@ -17,7 +17,11 @@ Public Class CardTests
             Ui.Run(Sub() CardViewerForm.ListView1.Items.Find("Test Deck", False)(0).Selected = True)
             Assert.True(Ui.WaitFor(Function() CardViewerForm.FlowLayoutPanel1.Controls.Count = 10 AndAlso CardViewerForm.lblStatusPages.Text = "Page 1 of 2"))
             Assert.True(Ui.Run(Function() CardViewerForm.btnNextPage.Enabled AndAlso Not CardViewerForm.btnPreviousPage.Enabled))
-            Ui.Run(Sub() CardViewerForm.btnNextPage.PerformClick())
+            ' A second click while the page is still loading changes nothing.
+            Ui.Run(Sub()
+                       CardViewerForm.btnNextPage.PerformClick()
+                       CardViewerForm.btnNextPage.PerformClick()
+                   End Sub)
             Assert.True(Ui.WaitFor(Function() CardViewerForm.FlowLayoutPanel1.Controls.Count = 2 AndAlso CardViewerForm.lblStatusPages.Text = "Page 2 of 2"))
             Assert.Equal({"211", "212"}, Ui.Run(Function() CardViewerForm.FlowLayoutPanel1.Controls.Cast(Of Control).Select(Function(p) p.Tag.ToString).ToArray))
 
@@ -228,6 +232,19 @@ Public Class CardTests
             Ui.Run(Sub() up.BeginInvoke(Sub() up.btnUpload.PerformClick()))
             AcceptWarning()
             Assert.Equal("Your card has been uploaded successfully!" & vbNewLine & vbNewLine & "Hikari staff members will check your card and upon approval, a price will be set for it.", Ui.TakeMessage())
+            Assert.Equal("Would you like to submit another card?", Ui.TakeMessage(DialogResult.Yes))
+
+            ' Another card of the same brand: the brand is checked again
+            ChooseImage(up, MakeJpg(400, 300))
+            Ui.Run(Sub()
+                       up.txtCardName.Text = "Red Sun"
+                       up.txtCardSeries.Text = "Night Skies"
+                       up.chkCopyrightNotAvailable.Checked = True
+                   End Sub)
+            CheckBrand(up, "Test Brand")
+            Ui.Run(Sub() up.BeginInvoke(Sub() up.btnUpload.PerformClick()))
+            AcceptWarning()
+            Assert.StartsWith("Your card has been uploaded successfully!", Ui.TakeMessage())
             Assert.Equal("Would you like to submit another card?", Ui.TakeMessage(DialogResult.No))
             Assert.True(Ui.WaitFor(Function() Not UploadStationFormOpen))
         Finally
@@ -295,6 +312,11 @@ Public Class CardTests
             Assert.StartsWith("ok-", other.GetText("card-buy", "CardID", "203", "SellerNickname", "CardPeer"))
             ' Opened as a store link does it, twice: the second time every thumbnail is cached ("x" entries, sold as "sx")
             Assert.True(Ui.Run(Function() general_2.Download_OwnedCardList_IfNeeded()).Result)
+            ' Opened together with Hikari's store, each window gets its own seller's cards
+            Dim strShuffle As String = Ui.Run(Function() general.ASPClient.GetStringAsync(New Uri(general.strASPUrl & "user.ashx?action=shuffle-get"))).Result
+            Dim tasks = Ui.Run(Function() {cardsmdl.DownloadSellerStore("CardPeer", "3-203,204,205"), cardsmdl.DownloadSellerStore("Hikari", strShuffle.Substring(3))})
+            Assert.True(tasks.All(Function(t) t.Result))
+            Assert.StartsWith("Welcome to my store!", Ui.Run(Function() Application.OpenForms.OfType(Of buyfrm).Single(Function(b) b.strSellerNickname = "Hikari").lblWelcomeMessage.Text))
             For i As Integer = 1 To 2
                 Assert.True(Ui.Run(Function() cardsmdl.DownloadSellerStore("CardPeer", "3-203,204,205")).Result)
             Next
@@ -315,7 +337,11 @@ Public Class CardTests
             Assert.True(Ui.WaitFor(Function() CardStatus(store.FlowLayoutPanel1, "205") = "Seller has no more cards for sell"))
             Assert.False(Ui.Run(Function() store.FlowLayoutPanel1.Controls.Cast(Of Control).SelectMany(Function(p) p.Controls.OfType(Of Button)).Any(Function(b) b.Enabled)))
         Finally
-            Ui.Run(Sub() If store IsNot Nothing Then store.Close())
+            Ui.Run(Sub()
+                       For Each frm As buyfrm In Application.OpenForms.OfType(Of buyfrm).ToList()
+                           frm.Close()
+                       Next
+                   End Sub)
         End Try
     End Sub
 
