@@ -597,7 +597,7 @@ Partial Public Class consolefrm
     ''' Without a '-' the order stays "-1", and a repeated text keeps its first order.
     ''' </summary>
     Private Sub AddOption(strScript As String)
-        Dim strOptionOrder As String = CInt(-1)
+        Dim strOptionOrder As String = "-1"
 
         'Find end of option writing
         Dim intPos As Int16 = strScript.IndexOf(vbCrLf)

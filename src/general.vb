@@ -286,8 +286,8 @@ Module general
                 ' kinds are read.
                 If linkControl.Name.StartsWith("TemplateLinkLabelTimeAndCopy") Then
                     strChatTimeAndDate = linkControl.Text
-                    Dim intIndexOfSpace As Single = strChatTimeAndDate.LastIndexOf(" ") 'removes " Copy" from end of text
-                    If intIndexOfSpace > -1 Then strChatTimeAndDate = strChatTimeAndDate.Substring(0, CInt(intIndexOfSpace))
+                    Dim intIndexOfSpace As Integer = strChatTimeAndDate.LastIndexOf(" ") 'removes " Copy" from end of text
+                    If intIndexOfSpace > -1 Then strChatTimeAndDate = strChatTimeAndDate.Substring(0, intIndexOfSpace)
                 ElseIf linkControl.Name.StartsWith("TemplateLinkLabelChat") Then
                     strChatText = linkControl.Text
                 ElseIf linkControl.Name.StartsWith("TemplateLinklblNickname") Then
@@ -383,11 +383,11 @@ Module general
                             If frm.txtChat.CanFocus = True Then frm.txtChat.Focus()
                             frm = Nothing
                     End Select
-                    Dim intIndexOfSpace As Single = 0
+                    Dim intIndexOfSpace As Integer = 0
                     For Each ctrlLinks In pnlContainer.Controls.OfType(Of LinkLabel)
                         If ctrlLinks.Name.StartsWith(strTimeAndDateControlName) Then
                             intIndexOfSpace = ctrlLinks.Text.LastIndexOf(" ") 'removes " Copy" from end of text
-                            If intIndexOfSpace > -1 Then strTimeAndDate = ctrlLinks.Text.Substring(0, CInt(intIndexOfSpace))
+                            If intIndexOfSpace > -1 Then strTimeAndDate = ctrlLinks.Text.Substring(0, intIndexOfSpace)
                         ElseIf ctrlLinks.Name.StartsWith(strChatTextControlName) Then
                             strChatText = ctrlLinks.Text
                         ElseIf ctrlLinks.Name.StartsWith("TemplateLinklblNickname") Then
@@ -767,7 +767,7 @@ Module general
         ' Panel names cycle through Panel0 to Panel9999. Resetting to -1 makes the next increment
         ' produce 0, and the counter never reaches the Short limit.
         If ChatPanelCounter = 9999 Then ChatPanelCounter = -1
-        ChatPanelCounter += CShort(1)
+        ChatPanelCounter += 1
         newPanel.Name = "Panel" & ChatPanelCounter.ToString
         ' The Tag carries the TextType member name, and Normal panels get ";<nickname>" appended,
         ' e.g. "Normal;Sakura". ApplyColorsToChatLoad parses this string, so the two must keep the
@@ -1069,7 +1069,7 @@ Module general
                 End Select
             End If
             intCount = intCount + 1
-            strLen = strLen - CShort(1)
+            strLen = strLen - 1
         Loop
         Return NewOutput
     End Function
