@@ -454,9 +454,7 @@ Public Module cardsmdl
                 End Using
             End Using
             If IsNothing(bytes) Then Return Nothing
-            Dim jdSplits As New List(Of SplitType)
-            jdSplits = general_2.SplitMultiByte(bytes, strCardIDs_CommaSeparated)
-            Return jdSplits
+            Return general_2.SplitMultiByte(bytes, strCardIDs_CommaSeparated)
 
         Catch ex As Exception
             Return Nothing

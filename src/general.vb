@@ -94,8 +94,7 @@ Module general
     Public Function ShowCaptchaDialog(ByVal strChallengeText As String) As DialogResult
         Dim captcha As New captchafrm
         captcha.strCaptchaChallenge = strChallengeText
-        Dim intDialogResult As DialogResult = captcha.ShowDialog()
-        Return intDialogResult
+        Return captcha.ShowDialog()
     End Function
 
     Public Sub UpdateStoreListCount(ByRef FlowControl As FlowLayoutPanel, ByRef lblDisplay As Label)
@@ -1024,8 +1023,7 @@ Module general
             ' Only one leading status character is removed, e.g. "@+nick" becomes "+nick".
             strNick = RightString(strNick, Len(strNick) - 1)
         End If
-        Dim strReturn As String = strNick
-        Return strReturn
+        Return strNick
     End Function
 
     Public Function FindChatWindow(ByVal strChannel As String) As Form
