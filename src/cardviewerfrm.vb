@@ -349,9 +349,9 @@ Public Class cardviewerfrm
         GoToPage(intCurrentPage)
     End Sub
     Private Sub GetTotalPages()
-        ' Divides by 10, which must match IconTotalDisplay. 25 cards give 2.5, rounded up below to
-        ' 3; 20 cards give 2 with no fraction.
-        intTotalPages = lstCurrentFileListing.Count / 10
+        ' Divides by IconTotalDisplay (10). 25 cards give 2.5, rounded up below to 3; 20 cards give
+        ' 2 with no fraction.
+        intTotalPages = lstCurrentFileListing.Count / IconTotalDisplay
 
         Dim strTotalPages As String = intTotalPages.ToString(System.Globalization.CultureInfo.InvariantCulture)
         ' The fraction is written with a period whatever the current culture.

@@ -165,7 +165,7 @@ Partial Public Class consolefrm
                     ASPClient.DefaultRequestHeaders.Add("SecretQuestion", strSecretQuestion)
                     ASPClient.DefaultRequestHeaders.Add("SecretAnswer", strSecretAnswer)
                     ASPClient.DefaultRequestHeaders.Add("Email", strEmail)
-                    ASPClient.DefaultRequestHeaders.Add("ClientVersion", CShort(5).ToString())
+                    ASPClient.DefaultRequestHeaders.Add("ClientVersion", intHikariVersion.ToString())
 
                     strAuthHeader_PasswordForPost = NicknameLCase & ":" & NickPassword
 

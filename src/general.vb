@@ -265,7 +265,7 @@ Module general
                     ' The save header goes at the very top, above the first chat line.
                     strSaveThis = strSaveThis.Insert(0, strSavingDateInsert)
                     IO.File.WriteAllText(dlgSaveMessage.FileName, strSaveThis)
-                    CreateChatBox(strActiveChannelOrPM_LCase, "Chat session saved to: " & dlgSaveMessage.FileName, 1, , MainFlowLayoutPanel)
+                    CreateChatBox(strActiveChannelOrPM_LCase, "Chat session saved to: " & dlgSaveMessage.FileName, general.TextType.Notice, , MainFlowLayoutPanel)
                 End If
             End If
         Catch ex As Exception
@@ -451,7 +451,7 @@ Module general
             If lstVIPFriends.Contains(strLower) = False Then
                 CreateChatBox(strActiveChannelOrPM_LCase, "Just a " & _
                               "reminder that '" & strRemoteNick & "' is not in your " & _
-                              "VIP Friends list. You can change this by clicking on Options / VIP Friends.", 1)
+                              "VIP Friends list. You can change this by clicking on Options / VIP Friends.", general.TextType.Notice)
             End If
         End If
         Harmonize(strRemoteNick)
@@ -904,13 +904,13 @@ Module general
             ' other than "error", "ok-" or "pr-" shows nothing, but the Finally still clears the
             ' busy flag.
             If SecondFlowerCatchAttempt = False And strText.StartsWith("error") = True Then
-                CreateChatBox(strActiveChannelOrPM_LCase, "Oops! I missed the flower! Try again.", 1)
+                CreateChatBox(strActiveChannelOrPM_LCase, "Oops! I missed the flower! Try again.", general.TextType.Notice)
                 SecondFlowerCatchAttempt = True
                 Exit Sub
             ElseIf SecondFlowerCatchAttempt = True And strText.StartsWith("error") = True Then
                 strText = CStr(mdifrm.pb_Flower.Tag)
                 ResetFlower()
-                CreateChatBox(strActiveChannelOrPM_LCase, "Oops! I missed again, and the " & strText & " flower ran away!", 1)
+                CreateChatBox(strActiveChannelOrPM_LCase, "Oops! I missed again, and the " & strText & " flower ran away!", general.TextType.Notice)
                 Exit Sub
             ElseIf strText.StartsWith("ok-") = True Or strText.StartsWith("pr-") = True Then
                 If strText.StartsWith("pr-") = True Then bolPermPoints = True
@@ -942,7 +942,7 @@ Module general
                 Else
                     strSum = "points have"
                 End If
-                CreateChatBox(strActiveChannelOrPM_LCase, "The " & strColorCatch & " flower was caught and " & strPoints & " " & strSum & " been added to your total!", 1)
+                CreateChatBox(strActiveChannelOrPM_LCase, "The " & strColorCatch & " flower was caught and " & strPoints & " " & strSum & " been added to your total!", general.TextType.Notice)
                 Exit Sub
             End If
         Catch ex As Exception
@@ -955,7 +955,7 @@ Module general
                 CreateChatBox(strActiveChannelOrPM_LCase, _
                             "You have collected enough points to be able to edit your profile and send " & _
                             "private messages! You can now change your icon! To start editing your profile, click on the Home tab, " & _
-                            "then click on Profile Area.", 1)
+                            "then click on Profile Area.", general.TextType.Notice)
             End If
         End Try
     End Sub
@@ -999,10 +999,10 @@ Module general
             lstChatfrms.Add(strLCaseChannel, frmchat)
             bolUserIsInAChannel = True
             If VIP_PrivateMessagesList_Enabled = True AndAlso lstVIPFriends.Count > 0 Then
-                CreateChatBox(strChannel, "Reminder: The VIP list is enabled. You will receive private messages only from those in your VIP list", 1, , frmchat.MainFlowLayoutPanel)
+                CreateChatBox(strChannel, "Reminder: The VIP list is enabled. You will receive private messages only from those in your VIP list", general.TextType.Notice, , frmchat.MainFlowLayoutPanel)
             End If
             If VIP_HarmonizationList_Enabled = True AndAlso lstVIPFriends.Count > 0 Then
-                CreateChatBox(strChannel, "Reminder: The VIP list is enabled. You will receive harmonization requests only from those in your VIP list", 1, , frmchat.MainFlowLayoutPanel)
+                CreateChatBox(strChannel, "Reminder: The VIP list is enabled. You will receive harmonization requests only from those in your VIP list", general.TextType.Notice, , frmchat.MainFlowLayoutPanel)
             End If
             frmchat.Show()
         End If
@@ -1256,24 +1256,24 @@ Module general
             ' reply that is neither a known error nor "ok" stops here.
             If strOut.StartsWith("error-user1") = True Then
                 general.CreateChatBox(strActiveChannelOrPM_LCase, _
-                                      "Harmonization: Your nick/password are incorrect OR profile does not exist.", 1)
+                                      "Harmonization: Your nick/password are incorrect OR profile does not exist.", general.TextType.Notice)
                 Exit Sub
             ElseIf strOut.StartsWith("error-user2") = True Then
                 general.CreateChatBox(strActiveChannelOrPM_LCase, _
                                       "Harmonization: Remote user: " & strRemoteNick & ", does not " & _
-                                      "have a profile. Harmonization cannot continue with this user.", 1)
+                                      "have a profile. Harmonization cannot continue with this user.", general.TextType.Notice)
                 Exit Sub
             ElseIf strOut.StartsWith("ok") = False Then
                 general.CreateChatBox(strActiveChannelOrPM_LCase, _
-                                      "Harmonization: Server connection could not be initiated, please try again later", 1)
+                                      "Harmonization: Server connection could not be initiated, please try again later", general.TextType.Notice)
                 Exit Sub
             End If
 
             Await cmdSendCTCP(strRemoteNick, "harmonizeme", "")
-            general.CreateChatBox(strActiveChannelOrPM_LCase, "Harmonize request sent to " & strRemoteNick & "...", 1)
+            general.CreateChatBox(strActiveChannelOrPM_LCase, "Harmonize request sent to " & strRemoteNick & "...", general.TextType.Notice)
         Catch ex As Exception
             general.CreateChatBox(strActiveChannelOrPM_LCase, _
-                                  "Harmonization: Server connection could not be initiated, please try again later", 1)
+                                  "Harmonization: Server connection could not be initiated, please try again later", general.TextType.Notice)
         Finally
             ' Any copy of the header in the shared client's default headers is removed on every
             ' path to keep it off later requests.
@@ -1310,13 +1310,13 @@ Module general
         Dim strRandID As String
         Dim strFlowerCatchResponse As String
         If bolFlowerCatchBusy = True Then Exit Sub
-        If mdifrm.Splitter_Flower_Area.Visible = False Then general.CreateChatBox(strActiveChannelOrPM_LCase, "There are no flowers around to be caught!", 1) : Exit Sub
+        If mdifrm.Splitter_Flower_Area.Visible = False Then general.CreateChatBox(strActiveChannelOrPM_LCase, "There are no flowers around to be caught!", general.TextType.Notice) : Exit Sub
         ' strText must start with the six-character "/catch" command, or Remove throws before the
         ' Try. For example, "/catch 123" leaves " 123", and the leading space is put back into the
         ' comparison below.
         strRandID = strText.Remove(0, 6)
         strRandID = strRandID.TrimEnd
-        If String.Compare("/catch" & strRandID, mdifrm.lblFlowerCatch.Tag.ToString, True) <> 0 Then general.CreateChatBox(strActiveChannelOrPM_LCase, "Flower catch missed. Try again!", 1) : Exit Sub
+        If String.Compare("/catch" & strRandID, mdifrm.lblFlowerCatch.Tag.ToString, True) <> 0 Then general.CreateChatBox(strActiveChannelOrPM_LCase, "Flower catch missed. Try again!", general.TextType.Notice) : Exit Sub
         Try
             FlowerCatchUri = New Uri(strASPUrl + "user.ashx?action=flower-catch")
 

@@ -231,12 +231,12 @@ Public Class mdifrm
                             ControlChars.NewLine & "Topic set by: " & IRCChannelStorage.strTopicSetBy, 1, "", ChatForm.MainFlowLayoutPanel)
                 ChatForm.lblTopic.Text = "Chat Topic: " & IRCChannelStorage.strTopic
             Else
-                CreateChatBox(channel, "No topic has been set", 1, "", ChatForm.MainFlowLayoutPanel)
+                CreateChatBox(channel, "No topic has been set", general.TextType.Notice, "", ChatForm.MainFlowLayoutPanel)
                 ChatForm.lblTopic.Text = "Chat Topic: (No topic has been set)"
             End If
 
             'Show message that you've joined the channel
-            CreateChatBox(channel, "You have joined " & channel, 1, "", ChatForm.MainFlowLayoutPanel)
+            CreateChatBox(channel, "You have joined " & channel, general.TextType.Notice, "", ChatForm.MainFlowLayoutPanel)
             If Not UserIsNetworkAdmin Then ClientIsOpInChannel(channel) 'Admins normally have auto-op status.
             ShowOpMenusBasedOnOpStatus(channel, ChatForm) 'Show or hide the op menus
 
@@ -884,7 +884,7 @@ Public Class mdifrm
 
         Finally
             If strResponse.StartsWith("ok") = False Then
-                CreateChatBox(strActiveChannelOrPM_LCase, "The connection to the server seems to have timed out. Please reconnect to Hikari Anime Chat.", 1, "", Nothing)
+                CreateChatBox(strActiveChannelOrPM_LCase, "The connection to the server seems to have timed out. Please reconnect to Hikari Anime Chat.", general.TextType.Notice, "", Nothing)
             End If
         End Try
 
