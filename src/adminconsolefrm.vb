@@ -418,18 +418,18 @@ Public Class adminconsolefrm
         If Verify_Hikari_Online() = False Then Exit Sub
 
         Try
-            Dim strValue As MsgBoxResult = MsgBox("Select Yes to lock the topic" & vbCrLf &
+            Dim msgResult As MsgBoxResult = MsgBox("Select Yes to lock the topic" & vbCrLf &
                       "Select No to unlock the topic" & vbCrLf & "Select Cancel to make no changes",
                      MsgBoxStyle.AbortRetryIgnore + vbInformation + vbOKCancel, "Lock Topic")
 
-            If strValue <> MsgBoxResult.Yes AndAlso strValue <> MsgBoxResult.No Then Exit Sub
+            If msgResult <> MsgBoxResult.Yes AndAlso msgResult <> MsgBoxResult.No Then Exit Sub
 
             EnableDelayTimer()
 
             ' Only Yes or No sends a command. Any other result sends nothing.
-            If strValue = MsgBoxResult.Yes Then
+            If msgResult = MsgBoxResult.Yes Then
                 Await CmdSendMessage("ChanServ", "SET " & strChannelConsoleLCase & " TOPICLOCK ON", False)
-            ElseIf strValue = MsgBoxResult.No Then
+            ElseIf msgResult = MsgBoxResult.No Then
                 Await CmdSendMessage("ChanServ", "SET " & strChannelConsoleLCase & " TOPICLOCK OFF", False)
             End If
 

@@ -117,7 +117,7 @@ Public Class privatechatfrm
 
             Dim strChatText As String = txtChat.Text
             strChatText = strChatText.Trim
-            Dim bnIsMe As Boolean = False
+            Dim bolIsAction As Boolean = False
 
             ' Blank input leaves the box as it is and saves no history.
             If String.IsNullOrWhiteSpace(strChatText) Then
@@ -149,7 +149,7 @@ Public Class privatechatfrm
 
                 'me
                 If strChatText_Lower.StartsWith("/me ") = True Then
-                    bnIsMe = True
+                    bolIsAction = True
                     ' The test uses the lowercased copy, so "/ME " also counts, but the text that
                     ' is sent keeps its original case.
                     strChatText = strChatText.Substring(4, strChatText.Length - 4)
@@ -184,7 +184,7 @@ Public Class privatechatfrm
             End If
 
             ' The line is echoed locally before the send is awaited.
-            If bnIsMe = True Then 'post a me statement
+            If bolIsAction = True Then 'post a me statement
                 CreateChatBox(strActivePrivateUserLCase, strChatText, TextType.Action, HikariClient.Nickname, MainFlowLayoutPanel)
                 Await HikariClient.CmdSendMessage(strActivePrivateUserLCase, strChatText, True)
             Else 'standard say
