@@ -3,13 +3,13 @@ Imports System.Net.Http
 Imports Hikari
 
 ''' <summary>
-''' Start and account jobs J2–J8 (sign in, sign out and reconnect, new account, password reset, channel
-''' list, Talk to Hikari, the console ad), then the rules they rest on. Seed accounts of these tests:
+''' Start and account (sign in, sign out and reconnect, new account, password reset, channel
+''' list, Talk to Hikari, the console ad), then the rules under them. Seed accounts of these tests:
 ''' Sora, Midori (captcha), Shiro (reset), Kuro (not approved), Haiiro (suspended), Akane (admin).
 ''' </summary>
 Public Class AccountTests
 
-    ''' <summary>J2: signed in, the console shows the channel list and the account's points.</summary>
+    ''' <summary>Signed in, the console shows the channel list and the account's points.</summary>
     <Fact>
     Public Sub SignInShowsTheChannelList()
         Session.SignIn("Sakura", "sakura123")
@@ -19,7 +19,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J2: "Remember password" keeps the password in its box and, encrypted, in the settings; unticked, neither.</summary>
+    ''' <summary>"Remember password" keeps the password in its box and, encrypted, in the settings; unticked, neither.</summary>
     <Fact>
     Public Sub RememberPasswordKeepsItEncryptedInTheSettings()
         ReadyToSignIn()
@@ -43,7 +43,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J2: three wrong passwords, then the captcha; answered, the sign-in is retried by itself although the password box was blanked (Remember password off).</summary>
+    ''' <summary>Three wrong passwords, then the captcha; answered, the sign-in is retried by itself although the password box was blanked (Remember password off).</summary>
     <Fact>
     Public Sub CaptchaAfterWrongPasswordsThenTheRetrySignsIn()
         ReadyToSignIn()
@@ -63,7 +63,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J2: Ctrl held on Sign in asks for the special password; an admin account then gets OPER (381 → network admin).</summary>
+    ''' <summary>Ctrl held on Sign in asks for the special password; an admin account then gets OPER (381 → network admin).</summary>
     <Fact>
     Public Sub CtrlSignInAsksTheSpecialPasswordAndOpersAnAdmin()
         ReadyToSignIn()
@@ -93,7 +93,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J3: a lost connection shows the sign-in panel; the reconnect timer signs back in and rejoins the channel.</summary>
+    ''' <summary>A lost connection shows the sign-in panel; the reconnect timer signs back in and rejoins the channel.</summary>
     <Fact>
     Public Sub LostConnectionShowsTheSignInPanelAndTheTimerReconnects()
         Session.SignIn("Sora", "sora123")
@@ -113,7 +113,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J4: Sign up opens the form; the new account is made and can sign in.</summary>
+    ''' <summary>Sign up opens the form; the new account is made and can sign in.</summary>
     <Fact>
     Public Sub SignUpCreatesAnAccountThatCanSignIn()
         ReadyToSignIn()
@@ -140,7 +140,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J5: Forgot password → code by mail (the stand-in's log) → secret question → new password that signs in.</summary>
+    ''' <summary>Forgot password → code by mail (the stand-in's log) → secret question → new password that signs in.</summary>
     <Fact>
     Public Sub ForgotPasswordResetsItWithTheMailedCode()
         ReadyToSignIn()
@@ -174,7 +174,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J6: a channel's details; Chat Here joins; double-click brings the open window forward; #roleplay refused; recent on top.</summary>
+    ''' <summary>A channel's details; Chat Here joins; double-click brings the open window forward; #roleplay refused; recent on top.</summary>
     <Fact>
     Public Sub ChannelListShowsDetailsJoinsAndPutsRecentOnTop()
         Session.SignIn("Sora", "sora123")
@@ -208,7 +208,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J7: Talk to Hikari types its text, offers options and saves the choice made.</summary>
+    ''' <summary>Talk to Hikari types its text, offers options and saves the choice made.</summary>
     <Fact>
     Public Sub TalkToHikariTypesTextOffersOptionsAndSavesTheChoice()
         ReadyToSignIn()
@@ -244,7 +244,7 @@ Public Class AccountTests
         Session.SignOut()
     End Sub
 
-    ''' <summary>J8: the console shows the stand-in's text ad with its link.</summary>
+    ''' <summary>The console shows the stand-in's text ad with its link.</summary>
     <Fact>
     Public Sub ConsoleShowsTheTextAd()
         Session.SignIn("Sora", "sora123")

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Hikari
 
 Public Class CardTests
-    ''' <summary>J20: My Cards shows the categories, pages of 10, search, the full-size card, and deletes a card.</summary>
+    ''' <summary>My Cards shows the categories, pages of 10, search, the full-size card, and deletes a card.</summary>
     <Fact>
     Public Sub MyCardsPagesSearchesShowsAndDeletes()
         Session.SignOut()
@@ -63,7 +63,7 @@ Public Class CardTests
         End Try
     End Sub
 
-    ''' <summary>J21: Hikari's store opens from "Buy Cards"; buying a card updates its status, the points, the level and what is still affordable.</summary>
+    ''' <summary>Hikari's store opens from "Buy Cards"; buying a card updates its status, the points, the level and what is still affordable.</summary>
     <Fact>
     Public Sub BuyFromHikarisStore()
         Session.SignOut()
@@ -95,7 +95,7 @@ Public Class CardTests
         End Try
     End Sub
 
-    ''' <summary>J22, seller side: the program sells two cards in a channel; a peer sees the store, buys one and says so.</summary>
+    ''' <summary>Seller side: the program sells two cards in a channel; a peer sees the store, buys one and says so.</summary>
     <Fact>
     Public Sub SellCardsInAChannel()
         Dim buyer As New WebPeer("CardPeer", "peer123")
@@ -154,7 +154,7 @@ Public Class CardTests
         End Try
     End Sub
 
-    ''' <summary>J22, buyer side: a peer's store already open in a channel shows as a link; the program opens it, buys, and sees another card sold.</summary>
+    ''' <summary>Buyer side: a peer's store already open in a channel shows as a link; the program opens it, buys, and sees another card sold.</summary>
     <Fact>
     Public Sub BuyFromAStoreInAChannel()
         Dim seller As New WebPeer("CardPeer", "peer123")
@@ -207,7 +207,7 @@ Public Class CardTests
         End Try
     End Sub
 
-    ''' <summary>J23: a card is submitted from "Submit a Card": picture, brand check, warning dialog, upload, result.</summary>
+    ''' <summary>A card is submitted from "Submit a Card": picture, brand check, warning dialog, upload, result.</summary>
     <Fact>
     Public Sub SubmitACard()
         Session.SignOut()

@@ -222,7 +222,7 @@ Public Class ChatTests
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
     End Sub
 
-    ' ---- J9 channel window ---------------------------------------------------------------------
+    ' ---- channel window ------------------------------------------------------------------------
 
     <Fact>
     Public Sub ChannelWindowSendsReceivesAndListsNicks()
@@ -303,7 +303,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J10 operator actions ------------------------------------------------------------------
+    ' ---- operator actions ----------------------------------------------------------------------
 
     <Fact>
     Public Sub OperatorActionsAndChannelSettings()
@@ -384,7 +384,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J11 network admin ----------------------------------------------------------------------
+    ' ---- network admin --------------------------------------------------------------------------
 
     <Fact>
     Public Sub NetworkAdminGlinesShunsAndFindsUsers()
@@ -427,7 +427,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J12 private chat -----------------------------------------------------------------------
+    ' ---- private chat ---------------------------------------------------------------------------
 
     <Fact>
     Public Sub PrivateChatOpensTalksAndObeysOptions()
@@ -510,12 +510,12 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J19 save a chat ------------------------------------------------------------------------
+    ' ---- save a chat ----------------------------------------------------------------------------
 
     <Fact>
     Public Sub SavesAChatToATextFile()
         Session.SignIn("Sakura", "sakura123")
-        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "chatjobs-" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "chattests-" & Guid.NewGuid().ToString("N") & ".txt")
         Using pal As New IrcPeer("Chatpal")
             pal.Send("PRIVMSG Sakura :a line to keep")
             Dim pw = PrivateWindow("chatpal")
@@ -532,7 +532,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J16 My Mentions ------------------------------------------------------------------------
+    ' ---- My Mentions ----------------------------------------------------------------------------
 
     Private Shared Function OpenMentions() As nickmentionfrm
         Ui.Run(Sub() ClickLink(consoleForm.lblNickMentions))
@@ -543,7 +543,7 @@ Public Class ChatTests
     <Fact>
     Public Sub MyMentionsLogsMentionsAndCaptureWords()
         Session.SignIn("Sakura", "sakura123")
-        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "chatjobs-" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "chattests-" & Guid.NewGuid().ToString("N") & ".txt")
         Using peer As New IrcPeer("Mentionpeer")
             peer.Send("JOIN " & Chan)
             peer.Send("JOIN #chatquiet")
@@ -592,7 +592,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J17 blocks -----------------------------------------------------------------------------
+    ' ---- blocks ---------------------------------------------------------------------------------
 
     <Fact>
     Public Sub BlocksAreObeyedAndSaved()
@@ -672,7 +672,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- J18 Options ----------------------------------------------------------------------------
+    ' ---- Options --------------------------------------------------------------------------------
 
     Private Shared Function NoticeBackColors(w As chatfrm) As List(Of Drawing.Color)
         Return Ui.Run(Function() w.MainFlowLayoutPanel.Controls.OfType(Of Panel).Where(Function(p) CStr(p.Tag) = "Notice").Select(Function(p) p.BackColor).ToList())
@@ -681,7 +681,7 @@ Public Class ChatTests
     <Fact>
     Public Sub OptionsChangeOpenWindowsAndFilterWords()
         Session.SignIn("Sakura", "sakura123")
-        Dim strImage As String = IO.Path.Combine(IO.Path.GetTempPath(), "chatjobs-" & Guid.NewGuid().ToString("N") & ".png")
+        Dim strImage As String = IO.Path.Combine(IO.Path.GetTempPath(), "chattests-" & Guid.NewGuid().ToString("N") & ".png")
         Using bmp As New Drawing.Bitmap(64, 64)
             bmp.Save(strImage, Drawing.Imaging.ImageFormat.Png)
         End Using
@@ -755,7 +755,7 @@ Public Class ChatTests
         CloseWindows()
     End Sub
 
-    ' ---- rules the jobs rest on -----------------------------------------------------------------
+    ' ---- rules ----------------------------------------------------------------------------------
 
     ''' <summary>Hands a server line to the program's IRC line handler, as its read loop does.</summary>
     Private Shared Sub FromServer(strLine As String)

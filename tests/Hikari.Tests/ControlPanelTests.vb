@@ -1,6 +1,6 @@
 Imports Hikari
 
-''' <summary>J15 Channel Control Panel (adminconsolefrm), against the stand-in's services.</summary>
+''' <summary>Channel Control Panel (adminconsolefrm), against the stand-in's services.</summary>
 Public Class ControlPanelTests
 
     <Fact>

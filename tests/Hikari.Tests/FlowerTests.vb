@@ -1,6 +1,6 @@
 Imports Hikari
 
-''' <summary>J13 flowers and J14 harmonize, against the stand-in.</summary>
+''' <summary>Flowers and harmonize, against the stand-in.</summary>
 Public Class FlowerTests
     Private Const FlowerChannel As String = "#flowertests"
     Private Const HarmonyChannel As String = "#harmonytests"

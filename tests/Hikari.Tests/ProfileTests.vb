@@ -4,14 +4,14 @@ Imports System.IO
 Imports Hikari
 
 ''' <summary>
-''' J24 profile viewer, J25 profile manager, J26 About window and donation key.
+''' Profile viewer, profile manager, About window and donation key.
 ''' Accounts: Tomoyo (privileged, owns the profile images), Meiling (privileged, views and reports), Suppi (no privileges).
 ''' </summary>
 Public Class ProfileTests
     Private Shared ReadOnly strDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "proftests-" & Process.GetCurrentProcess().Id)).FullName
     Private Shared bolTomoyoHasImages As Boolean
 
-#Region "Jobs"
+#Region "Features"
 
     <Fact>
     Public Sub ViewerShowsAProfileItsImagesSavesAndReports()
