@@ -373,6 +373,8 @@ Public Class AccountTests
     <Fact>
     Public Sub AdReplyShowsTextOrBanner()
         Session.SignIn("Sora", "sora123")
+        ' The ad the sign-in downloads comes first, so it cannot replace the made-up one below.
+        Assert.True(Ui.WaitFor(Function() consoleForm.lblAdLink1.Visible), "the sign-in's ad")
         Dim bytPng As Byte()
         Using bmp As New Drawing.Bitmap(40, 10), ms As New MemoryStream
             bmp.Save(ms, Drawing.Imaging.ImageFormat.Png)
