@@ -444,15 +444,7 @@ Public Module cardsmdl
             Dim bytes As Byte()
             Dim _uri As New Uri("https://cards-service.example/app4/user.ashx")
             Dim strURL As String = "https://cards-service.example/app4/user.ashx?action=thumbnails-get"
-            ' The header is set on this request only, so overlapping requests on the shared
-            ' ASPClient do not carry each other's values.
-            Using ThumbnailsRequest As New HttpRequestMessage(HttpMethod.Get, strURL)
-                ThumbnailsRequest.Headers.Add("Cards", strCardIDs_CommaSeparated)
-                Using ThumbnailsResponse As HttpResponseMessage = Await ASPClient.SendAsync(ThumbnailsRequest)
-                    ThumbnailsResponse.EnsureSuccessStatusCode()
-                    bytes = Await ThumbnailsResponse.Content.ReadAsByteArrayAsync()
-                End Using
-            End Using
+            bytes = Await GetBytesWithHeadersAsync(New Uri(strURL), "Cards", strCardIDs_CommaSeparated)
             If IsNothing(bytes) Then Return Nothing
             Return general_2.SplitMultiByte(bytes, strCardIDs_CommaSeparated)
 
@@ -625,18 +617,8 @@ Public Module cardsmdl
             Next
 
             Dim strX As String = String.Join(",", lstX)
-            ' These headers are set on this request only, so overlapping requests on the shared
-            ' ASPClient do not carry each other's values.
             Dim strURL As New Uri("https://cards-service.example/app4/user.ashx?action=store-get")
-            Dim bytes As Byte() = Nothing
-            Using StoreRequest As New HttpRequestMessage(HttpMethod.Get, strURL)
-                StoreRequest.Headers.Add("SellerNickname", strNick)
-                StoreRequest.Headers.Add("ClientCached", strX)
-                Using StoreResponse As HttpResponseMessage = Await ASPClient.SendAsync(StoreRequest)
-                    StoreResponse.EnsureSuccessStatusCode()
-                    bytes = Await StoreResponse.Content.ReadAsByteArrayAsync()
-                End Using
-            End Using
+            Dim bytes As Byte() = Await GetBytesWithHeadersAsync(strURL, "SellerNickname", strNick, "ClientCached", strX)
             Dim strText As String = BytesToString(bytes)
             ' we also need to receive the thumbnails! SURPRISE HOUR (I aws hoping to have 10 lines only!) =D
             ' you must receive the buy window name and cost for each card too

@@ -1296,12 +1296,28 @@ Module general
     End Function
 
     Friend Async Function GetStringWithHeaderAsync(ByVal RequestUri As Uri, ByVal strHeaderName As String, ByVal strHeaderValue As String) As Task(Of String)
+        Using HeaderResponse As HttpResponseMessage = Await SendWithHeadersAsync(RequestUri, strHeaderName, strHeaderValue)
+            Return Await HeaderResponse.Content.ReadAsStringAsync()
+        End Using
+    End Function
+
+    Friend Async Function GetBytesWithHeadersAsync(ByVal RequestUri As Uri, ByVal ParamArray strHeaders() As String) As Task(Of Byte())
+        Using HeaderResponse As HttpResponseMessage = Await SendWithHeadersAsync(RequestUri, strHeaders)
+            Return Await HeaderResponse.Content.ReadAsByteArrayAsync()
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Sends a GET with the headers (name, value, name, value, ...) set on this request only, so
+    ''' overlapping requests on the shared ASPClient do not carry each other's values. A reply that
+    ''' is not a success status throws, as GetStringAsync and GetByteArrayAsync do.
+    ''' </summary>
+    Private Async Function SendWithHeadersAsync(ByVal RequestUri As Uri, ByVal ParamArray strHeaders() As String) As Task(Of HttpResponseMessage)
         Using HeaderRequest As New HttpRequestMessage(HttpMethod.Get, RequestUri)
-            HeaderRequest.Headers.Add(strHeaderName, strHeaderValue)
-            Using HeaderResponse As HttpResponseMessage = Await ASPClient.SendAsync(HeaderRequest)
-                HeaderResponse.EnsureSuccessStatusCode()
-                Return Await HeaderResponse.Content.ReadAsStringAsync()
-            End Using
+            For intI As Integer = 0 To strHeaders.Length - 2 Step 2
+                HeaderRequest.Headers.Add(strHeaders(intI), strHeaders(intI + 1))
+            Next
+            Return (Await ASPClient.SendAsync(HeaderRequest)).EnsureSuccessStatusCode()
         End Using
     End Function
 

@@ -1,7 +1,6 @@
 Imports System.Text
 Imports System.IO
 Imports System.Threading
-Imports System.Net.Http
 
 Public Class profilemanagerfrm
 
@@ -375,15 +374,7 @@ Public Class profilemanagerfrm
         Try
             lblIconApprovalStatus.Visible = False
             'Request headers
-            Dim bitImageBytes As Byte()
-            Using reqIcon As New HttpRequestMessage(HttpMethod.Get, uriaccount)
-                reqIcon.Headers.Add("RequestedNick", HikariClient.Nickname.ToLower)
-                reqIcon.Headers.Add("NonVerifiedIcon", "True")
-                Using respIcon As HttpResponseMessage = Await ASPClient.SendAsync(reqIcon)
-                    respIcon.EnsureSuccessStatusCode()
-                    bitImageBytes = Await respIcon.Content.ReadAsByteArrayAsync()
-                End Using
-            End Using
+            Dim bitImageBytes As Byte() = Await GetBytesWithHeadersAsync(uriaccount, "RequestedNick", HikariClient.Nickname.ToLower, "NonVerifiedIcon", "True")
             Dim strReturn As String = System.Text.Encoding.UTF8.GetString(bitImageBytes)
 
             If strReturn.StartsWith("nv-") Then bolNonVerifiedYet = True
@@ -513,14 +504,7 @@ Public Class profilemanagerfrm
 
         Try
 
-            Dim strASPWebsiteresponse As String
-            Using reqDesc As New HttpRequestMessage(HttpMethod.Get, uriaccount)
-                reqDesc.Headers.Add("RequestedProfileNick", HikariClient.Nickname)
-                Using respDesc As HttpResponseMessage = Await ASPClient.SendAsync(reqDesc)
-                    respDesc.EnsureSuccessStatusCode()
-                    strASPWebsiteresponse = Await respDesc.Content.ReadAsStringAsync()
-                End Using
-            End Using
+            Dim strASPWebsiteresponse As String = Await GetStringWithHeaderAsync(uriaccount, "RequestedProfileNick", HikariClient.Nickname)
 
             If strASPWebsiteresponse.StartsWith("ok-") Then
                 'Assess the description and let the user know.
