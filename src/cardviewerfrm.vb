@@ -146,7 +146,7 @@ Public Class cardviewerfrm
         Try
             lstCurrentFileListing.Clear()
             RemoveAllLinkLabelHandlers()
-            ClearCardPanels()
+            ClearAndDisposeControls(FlowLayoutPanel1)
             ImageList1.Images.Clear()
             Dim tmpCardDetails As New CardDetailsHolder
             For Each strCardID As String In AllOwnedCards
@@ -281,18 +281,11 @@ Public Class cardviewerfrm
         End Try
 
     End Sub
-    Private Sub ClearCardPanels()
-        Dim oldPanels() As Control = FlowLayoutPanel1.Controls.Cast(Of Control).ToArray()
-        FlowLayoutPanel1.Controls.Clear()
-        For Each oldPanel As Control In oldPanels
-            oldPanel.Dispose()
-        Next
-    End Sub
     Private Sub GoToPage(intNewPage As Int16)
         Dim bolLoadStarted As Boolean = False
         Try
             RemoveAllLinkLabelHandlers()
-            ClearCardPanels()
+            ClearAndDisposeControls(FlowLayoutPanel1)
             ImageList1.Images.Clear()
             If lstCurrentFileListing.Count = 0 Then
                 btnNextPage.Enabled = False
@@ -443,7 +436,7 @@ Public Class cardviewerfrm
     Private Sub ResetToDefault()
         lstCurrentFileListing.Clear()
         RemoveAllLinkLabelHandlers()
-        ClearCardPanels()
+        ClearAndDisposeControls(FlowLayoutPanel1)
         lblStatusTotalCards.Text = "Click on a category to start viewing cards"
         lblStatusPages.Text = "Ready"
         btnPreviousPage.Enabled = False

@@ -428,12 +428,7 @@ Public Class chatfrm
                     Exit Sub
                 ElseIf strChatTextLCase.StartsWith("/clear") Then
                     general.MainChatRemoveAllLinkLabelHandlers(Me.MainFlowLayoutPanel)
-                    Dim ctlRemoved(Me.MainFlowLayoutPanel.Controls.Count - 1) As Control
-                    Me.MainFlowLayoutPanel.Controls.CopyTo(ctlRemoved, 0)
-                    Me.MainFlowLayoutPanel.Controls.Clear()
-                    For Each ctl As Control In ctlRemoved
-                        ctl.Dispose()
-                    Next
+                    general.ClearAndDisposeControls(Me.MainFlowLayoutPanel)
                     Exit Sub
                 End If
             End If

@@ -250,6 +250,19 @@ Module general
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Removes every control from the container and disposes them, so their handles are released
+    ''' at once; Controls.Clear alone only detaches them.
+    ''' </summary>
+    Public Sub ClearAndDisposeControls(ByVal ctlContainer As Control)
+        Dim ctlRemoved(ctlContainer.Controls.Count - 1) As Control
+        ctlContainer.Controls.CopyTo(ctlRemoved, 0)
+        ctlContainer.Controls.Clear()
+        For Each ctl As Control In ctlRemoved
+            ctl.Dispose()
+        Next
+    End Sub
+
     Public Sub SaveChatAs(ByRef MainFlowLayoutPanel As CustomFlowLayoutPanel)
         Dim dlgSaveMessage As New SaveFileDialog
         Try

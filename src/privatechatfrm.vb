@@ -170,12 +170,7 @@ Public Class privatechatfrm
                     ' Handlers are detached while the link labels can still be reached through
                     ' Controls, because Clear drops them from the collection.
                     MainChatRemoveAllLinkLabelHandlers(MainFlowLayoutPanel)
-                    Dim ctlRemoved(MainFlowLayoutPanel.Controls.Count - 1) As Control
-                    MainFlowLayoutPanel.Controls.CopyTo(ctlRemoved, 0)
-                    MainFlowLayoutPanel.Controls.Clear()
-                    For Each ctl As Control In ctlRemoved
-                        ctl.Dispose()
-                    Next
+                    ClearAndDisposeControls(MainFlowLayoutPanel)
                     txtChat.Text = ""
 
                     Exit Sub
