@@ -31,6 +31,7 @@ Public Class imageviewerfrm
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error: " & ex.Message, "An error has occurred", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     

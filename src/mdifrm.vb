@@ -738,14 +738,14 @@ Public Class mdifrm
             'Backup the recent joined channel list
             consoleForm.RecentJoinedChannels_Save()
 
-            'Quit client
-            If HikariConnected = True Then Await SendRawText("QUIT")
-
             My.Settings.WindowState = Me.WindowState
             If Me.WindowState = FormWindowState.Normal Then
                 My.Settings.ClientSize = Me.Size
                 My.Settings.ClientLocation = Me.Location
             End If
+
+            'Quit client (last: the close does not wait for this Await)
+            If HikariConnected = True Then Await SendRawText("QUIT")
 
         Catch ex As Exception
 

@@ -185,7 +185,7 @@ Public Class profilemanagerfrm
 
             Dim aspuri As New Uri("https://service.example/app4/user.ashx?action=profile-submit")
             LinkUpdateDescription.Enabled = False
-            ASPClient.DefaultRequestHeaders.Add("NewProfileDescription", strProfileTextInput)
+            ASPClient.DefaultRequestHeaders.Add("NewProfileDescription", Uri.EscapeDataString(strProfileTextInput))
             Dim resp As String = Await ASPClient.GetStringAsync(aspuri)
             If resp.StartsWith("ok") Then
                 MessageBox.Show("Profile description has been updated successfully", "Done", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -676,7 +676,7 @@ Public Class profilemanagerfrm
             ' the text again.
             LinkUpdateDescription.Enabled = False
 
-            ASPClient.DefaultRequestHeaders.Add("NewProfileDescription", strNewDescription)
+            ASPClient.DefaultRequestHeaders.Add("NewProfileDescription", Uri.EscapeDataString(strNewDescription))
 
             Dim asyRead As Task(Of String) = ASPClient.GetStringAsync(uriaccount)
             Dim strRead As String = Await asyRead

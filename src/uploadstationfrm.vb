@@ -513,7 +513,7 @@ Public Class uploadstationfrm
 
             'Prepare and send request
             mpostdata.Add(New StreamContent(imageStream), "Card", "File")
-            mpostdata.Headers.Add("CardInfo", strCardInfo)
+            mpostdata.Headers.Add("CardInfo", Uri.EscapeDataString(strCardInfo))
             hrm = Await general.ASPClient.PostAsync(uriAddress, mpostdata)
 
             'Read values from Headers
@@ -596,7 +596,7 @@ Public Class uploadstationfrm
             btnUpload.Enabled = False
             ' The header goes on the shared client's default headers, so every request sent
             ' through general.ASPClient during this await carries it.
-            general.ASPClient.DefaultRequestHeaders.Add("BrandCheck", strBrandName)
+            general.ASPClient.DefaultRequestHeaders.Add("BrandCheck", Uri.EscapeDataString(strBrandName))
             Dim strReply As String = Await general.ASPClient.GetStringAsync(uriAddress)
 
             ' Any reply that does not start with "ok" counts as not a member. A request that

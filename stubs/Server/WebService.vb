@@ -96,7 +96,7 @@ Public Module WebService
             Case "store-stop" : Return New HttpReply(If(dictStores.Remove(acc.Nick), "ok", "error-nostore"))
             Case "get-specific-card" : Return GetSpecificCard(req, acc)
             Case "cardlist-get" : Return New HttpReply(CardListGet(acc))
-            Case "brand-check" : Return New HttpReply(If(IsBrandMember(req.Header("BrandCheck"), acc), "ok", "error-brand"))
+            Case "brand-check" : Return New HttpReply(If(IsBrandMember(Uri.UnescapeDataString(If(req.Header("BrandCheck"), "")), acc), "ok", "error-brand"))
             Case "card-add" : Return UploadReply(CardAdd(req, acc))
             Case "report-problem" : Return New HttpReply(ReportProblem(req, acc))
             Case "icon-get" : Return IconGet(req, acc)
@@ -708,8 +708,8 @@ Public Module WebService
     Private Function CardAdd(req As HttpRequest, acc As Account) As String
         If acc.Status = "suspended" Then Return "error-suspended"
         If Not HasPrivileges(acc) Then Return "error-privilege"
-        ' NA;name;series;NA;NA;nick;brand;copyright
-        Dim f() As String = If(req.Header("CardInfo"), "").Split(";"c)
+        ' NA;name;series;NA;NA;nick;brand;copyright, percent-encoded as a whole
+        Dim f() As String = Uri.UnescapeDataString(If(req.Header("CardInfo"), "")).Split(";"c)
         If f.Length < 8 OrElse String.IsNullOrWhiteSpace(f(1)) OrElse String.IsNullOrWhiteSpace(f(2)) Then Return "error-info"
         If Not IsBrandMember(f(6), acc) Then Return "error-brand"
         Dim bytCard As Byte() = MultipartFile(req, "Card")
@@ -736,7 +736,7 @@ Public Module WebService
     Private Function ProfileSubmit(req As HttpRequest, acc As Account) As String
         If acc.Status = "suspended" Then Return "error-suspended"
         If Not HasPrivileges(acc) Then Return "error-privilege"
-        Dim strText As String = If(req.Header("NewProfileDescription"), "")
+        Dim strText As String = Uri.UnescapeDataString(If(req.Header("NewProfileDescription"), ""))
         If strText.Length > 1000 Then Return "error-toolong"
         acc.Description = strText.Trim()
         Return "ok"

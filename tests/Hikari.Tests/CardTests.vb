@@ -234,10 +234,10 @@ Public Class CardTests
             Assert.Equal("Your card has been uploaded successfully!" & vbNewLine & vbNewLine & "Hikari staff members will check your card and upon approval, a price will be set for it.", Ui.TakeMessage())
             Assert.Equal("Would you like to submit another card?", Ui.TakeMessage(DialogResult.Yes))
 
-            ' Another card of the same brand: the brand is checked again
+            ' Another card of the same brand, its name not in ASCII: the brand is checked again
             ChooseImage(up, MakeJpg(400, 300))
             Ui.Run(Sub()
-                       up.txtCardName.Text = "Red Sun"
+                       up.txtCardName.Text = "Red Sun 赤い太陽"
                        up.txtCardSeries.Text = "Night Skies"
                        up.chkCopyrightNotAvailable.Checked = True
                    End Sub)

@@ -69,6 +69,10 @@ Public Class ProfileTests
                    End Sub)
             Assert.True(Ui.WaitFor(Function() Application.OpenForms.OfType(Of imageviewerfrm).Any(Function(f) f.pb_Main.Image IsNot Nothing)))
             Assert.Equal(New Size(210, 170), Ui.Run(Function() Application.OpenForms.OfType(Of imageviewerfrm).First().pb_Main.Image.Size))
+            ' Saved where it cannot be written: the user is told
+            Later(Sub() ClickLink(Application.OpenForms.OfType(Of imageviewerfrm).First().lblSaveAs))
+            PickFile(Path.Combine(strDir, "missing", "view.png"))
+            Assert.StartsWith("Error: ", Ui.TakeMessage())
             Ui.Run(Sub() Application.OpenForms.OfType(Of imageviewerfrm).First().Close())
             ' Delete it
             Ui.Run(Sub()
@@ -87,9 +91,9 @@ Public Class ProfileTests
             ' Description
             Ui.Run(Sub()
                        manager.TabControl1.SelectedTab = manager.TabPage4
-                       manager.txtProfileDescription.Text = "I film everything my best friend does. Updated."
-                       ClickLink(manager.LinkUpdateDescription)
+                       manager.txtProfileDescription.Text = "I film everything my best friend does." & vbCrLf & "Updated."
                    End Sub)
+            Later(Sub() ClickLink(manager.LinkUpdateDescription))
             Assert.Equal("Profile description has been updated successfully", Ui.TakeMessage())
             Assert.False(Ui.Run(Function() manager.LinkUpdateDescription.Enabled))
         Finally

@@ -21,6 +21,11 @@ Public Module Session
     Public Sub SignOut()
         If Not Ui.Run(Function() HikariClient.HikariConnected) Then Return
         Ui.Run(Sub() HikariClient.SendRawText("QUIT"))
+        WaitSignedOut()
+    End Sub
+
+    ''' <summary>Waits until a QUIT that was sent has disconnected the client and its sign-in panel can be used.</summary>
+    Public Sub WaitSignedOut()
         Assert.True(Ui.WaitFor(Function() Not HikariClient.HikariConnected))
         ' The sign-in panel is locked for ten ticks after a disconnect (ForceWaitSignin); end the wait early.
         Ui.Run(Sub()
